@@ -92,7 +92,7 @@ Partial Friend Class Main_Renamed
         ' no_double_click.
         Button_Hit_Time = DateAdd(DateInterval.Second, -5, TimeValue(Now))
 
-        readSMVersionfile()
+        readSMVersion()
 
         ' Office versions above 0 and below 16 hide the update button; 0 leaves it visible.
         If OfficeVersion < 16 And OfficeVersion > 0 Then UpdateButton.Visible = False
@@ -436,7 +436,7 @@ Partial Friend Class Main_Renamed
         End If
 
         'check for new version of stockmaster and download if exists
-        If readSMVersionfile() = True Then
+        If readSMVersion() = True Then
             Dim prompt As String
 
             If isDownloadAvailable() Then

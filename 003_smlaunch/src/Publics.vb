@@ -15,6 +15,7 @@ Module Publics 'all public variables and constants
     Public Const gpprog As Integer = 9
     Public Const tvprog As Integer = 10
     Public Const defhomedir As String = "C:\Stocks8"
+    Public Const CR As String = vbCrLf
 
 
     Public accessprogram As String
