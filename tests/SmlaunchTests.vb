@@ -57,7 +57,7 @@ Public Class SmlaunchTests
 
         Assert.True(File.Exists("C:\Stocks8\Stock_Manager.accde"))
         Assert.True(File.Exists(marker), "program not started")
-        Assert.Empty(UI.Messages)
+        Assert.Empty(Dialogs.Messages)
     End Sub
 
     <Fact>
@@ -67,7 +67,7 @@ Public Class SmlaunchTests
 
         Click(Form.GroupButton)
 
-        Assert.Contains(UI.Messages, Function(m) m.StartsWith("Program file not found") AndAlso m.Contains("Group_Reports.accde"))
+        Assert.Contains(Dialogs.Messages, Function(m) m.StartsWith("Program file not found") AndAlso m.Contains("Group_Reports.accde"))
     End Sub
 
     <Fact>
@@ -95,11 +95,12 @@ Public Class SmlaunchTests
 
         Click(Form.MinimiseButton)
 
-        Assert.Equal(FormWindowState.Minimized, Form.WindowState)
+        Assert.True(UI.WaitFor(Function() Form.WindowState = FormWindowState.Minimized))
         UI.Run(Sub() smlaunch.My.Settings.Reload())
         Assert.Equal(where, smlaunch.My.Settings.location)
         Assert.Equal(height, smlaunch.My.Settings.height)
         UI.Run(Sub() Form.WindowState = FormWindowState.Normal)
+        UI.WaitFor(Function() Form.WindowState = FormWindowState.Normal)
     End Sub
 
     <Fact>
@@ -107,7 +108,7 @@ Public Class SmlaunchTests
         UI.Run(Sub() Form.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                    Invoke(Form, {New KeyEventArgs(Keys.Control Or Keys.A)}))
 
-        Assert.Equal({"Version 11.1b"}, UI.Messages)
+        Assert.Equal({"Version 11.1b"}, Dialogs.Messages)
     End Sub
 
     <Fact>

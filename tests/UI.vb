@@ -1,27 +1,18 @@
-Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
-''' Runs test code on one thread with a message loop, as the programs run, and answers the modal
-''' message boxes and dialogs they open: each message box's text is kept in Messages and answered
-''' from Answers (OK/Yes when empty); any other modal form is handed to OnDialog.
+''' Runs test code on one thread with a message loop, as the programs run; Dialogs answers the
+''' message boxes and dialogs they open there.
 ''' </summary>
 Public Module UI
-    Public Messages As New List(Of String)
-    Public Answers As New Queue(Of DialogResult)
-    Public OnDialog As Action(Of Form)
-
     Private host As Form
-    Private ReadOnly seen As New HashSet(Of Form)
 
     Private Sub Start()
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
                                 host = New Form With {.ShowInTaskbar = False}
                                 Dim h = host.Handle
-                                Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
-                                AddHandler timer.Tick, AddressOf Answer
-                                timer.Start()
+                                StartAnswering()
                                 ready.Set()
                                 Application.Run()
                             End Sub)
@@ -57,29 +48,15 @@ Public Module UI
         Messages.Clear()
         Answers.Clear()
         OnDialog = Nothing
+        OnMessage = Nothing
     End Sub
 
-    ''' <summary>Lets the UI thread handle its pending events for ms milliseconds.</summary>
-    Public Sub Pump(ms As Integer)
-        Dim until = Now.AddMilliseconds(ms)
-        Do While Now < until
-            Application.DoEvents()
-            Thread.Sleep(10)
+    ''' <summary>Lets the UI thread handle its events until condition holds (5 seconds at most).</summary>
+    Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim until = Now.AddSeconds(5)
+        Do Until [Get](condition) OrElse Now > until
+            Thread.Sleep(50)
         Loop
-    End Sub
-
-    Private Sub Answer(sender As Object, e As EventArgs)
-        seen.RemoveWhere(Function(x) Not x.Visible)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal OrElse seen.Contains(f) Then Continue For
-            If f.GetType().FullName = "System.Windows.Forms.MessageBox+MessageBoxForm" Then
-                seen.Add(f)
-                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
-            ElseIf OnDialog IsNot Nothing Then
-                seen.Add(f)
-                OnDialog(f)
-            End If
-        Next
-    End Sub
+        Return [Get](condition)
+    End Function
 End Module

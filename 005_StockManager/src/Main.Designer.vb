@@ -19,6 +19,7 @@ Partial Class Main
     Public WithEvents StatusText As System.Windows.Forms.TextBox
     Public WithEvents Picture1 As System.Windows.Forms.PictureBox
     Public WithEvents QuitButton As System.Windows.Forms.Button
+    Public WithEvents StatusLabel As System.Windows.Forms.Label
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
@@ -28,6 +29,7 @@ Partial Class Main
         Me.Picture1 = New System.Windows.Forms.PictureBox()
         Me.StatusText = New System.Windows.Forms.TextBox()
         Me.QuitButton = New System.Windows.Forms.Button()
+        Me.StatusLabel = New System.Windows.Forms.Label()
         CType(Me.Picture1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -75,6 +77,12 @@ Partial Class Main
         Me.QuitButton.Text = "Exit"
         Me.QuitButton.UseVisualStyleBackColor = False
         '
+        'StatusLabel
+        '
+        Me.StatusLabel.Location = New System.Drawing.Point(14, 60)
+        Me.StatusLabel.Name = "StatusLabel"
+        Me.StatusLabel.Size = New System.Drawing.Size(363, 17)
+        '
         'Main
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -84,6 +92,7 @@ Partial Class Main
         Me.Controls.Add(Me.StatusText)
         Me.Controls.Add(Me.Picture1)
         Me.Controls.Add(Me.QuitButton)
+        Me.Controls.Add(Me.StatusLabel)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)

@@ -53,7 +53,7 @@ Partial Friend Class Main
             FTP_Port = commands(3)
             FTP_Username = commands(4)
             FTP_Password = commands(5)
-            FTP_FingerPrint = "ssh-ed25519 255 1gx2w8Rtv3wCgi7Jh8myf/KVd72cRQbow03UP8P095Q="
+            FTP_FingerPrint = My.Settings.FTP_FingerPrint
             home_path_server = commands(6)
             wait_cursor(True)
             Login()

@@ -8,6 +8,7 @@ Module Publics
     ''' </summary>
     Public FTP_Address As String, FTP_Port As String, FTP_Username As String, FTP_Password As String, FTP_FingerPrint As String
     Public FTP_Connected As Boolean
+    Public FTP_PassiveMode As Boolean
     Public PC_path_name As String
     Public PC_file_name As String
     Public Const retries As Integer = 3

@@ -200,6 +200,7 @@ Module FTP_functions
         connect()
         _session.RemoveFiles(foldername)
         Main.StatusLabel.Text = "Ready"
+        Return True
     End Function
 
 
