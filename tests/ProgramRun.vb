@@ -11,12 +11,16 @@ Public Class ProgramRun
     Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
 
     ''' <summary>Runs program (a path under the repository, or a full path) with args; answers are Yes, No, OK... for its message boxes.</summary>
-    Public Sub New(program As String, args As String, Optional answers As String = "", Optional seconds As Integer = 20)
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Root, "tests/Harness/bin/Debug/net48/Harness.exe") & """ " & args) With {
+    Public Sub New(program As String, args As String, Optional answers As String = "", Optional seconds As Integer = 20, Optional clicks As String = "")
+        ' The harness runs from the program's folder, so that the program finds what stands beside it.
+        Dim harness = Path.Combine(Path.GetDirectoryName(Path.Combine(Root, program)), "Harness.exe")
+        File.Copy(Path.Combine(Root, "tests/Harness/bin/Debug/net48/Harness.exe"), harness, True)
+        Dim info As New ProcessStartInfo("mono", """" & harness & """ " & args) With {
             .UseShellExecute = False, .RedirectStandardOutput = True}
         info.EnvironmentVariables("HARNESS_PROGRAM") = Path.Combine(Root, program)
         info.EnvironmentVariables("HARNESS_ANSWERS") = answers
         info.EnvironmentVariables("HARNESS_SECONDS") = CStr(seconds)
+        info.EnvironmentVariables("HARNESS_CLICKS") = clicks
         Using p = Process.Start(info)
             Output = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
@@ -43,6 +47,12 @@ Public Class ProgramRun
             Return ExitCode = 0 AndAlso Output.Contains("ENDED")
         End Get
     End Property
+
+    ''' <summary>The text the window's control of that name showed at the end.</summary>
+    Public Function Text(control As String) As String
+        Dim line = Output.Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith("TEXT " & control & ": "))
+        Return If(line Is Nothing, Nothing, line.Substring(control.Length + 7).Replace("|", vbCrLf))
+    End Function
 
     Public ReadOnly Property Messages As String()
         Get

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Main_Renamed
+Partial Class Main
 	Inherits System.Windows.Forms.Form
 
 	'Form overrides dispose to clean up the component list.
@@ -34,7 +34,7 @@ Partial Class Main_Renamed
 	<System.Diagnostics.DebuggerStepThrough()> _
 	Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
-		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Main_Renamed))
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Main))
 		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
 		Me.Picture1 = New System.Windows.Forms.PictureBox()
 		Me.LoginButton = New System.Windows.Forms.Button()

@@ -6,7 +6,7 @@ Imports System.Threading
 Imports System.Data
 Imports System.ComponentModel
 
-Friend Class Main_Renamed
+Friend Class Main
 	Inherits System.Windows.Forms.Form
     ' Class to bring another instance of this program to the front if the program is run again
     Class WindowHelper
@@ -185,6 +185,9 @@ Friend Class Main_Renamed
     Private Sub LoginButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LoginButton.Click
         On Error GoTo Login_fail
         disconnect()
+        ' Until this login succeeds, Send, Retrieve and Tidy are off.
+        logged_in = False
+        set_button_status()
         Me.Login()
 Login_ended:
         wait_cursor(False)
@@ -448,6 +451,8 @@ send_exit:
                 For Each hh_dir As String In firstLastDirs
                     hh_dir = hh_dir.Trim()
                     If IsNumeric(hh_dir) Then
+                        Dim failed_before As Short = retrieve_failed
+                        retrieve_failed = 0
                         hh_num = Val(hh_dir)
                         set_product_files(hh_num)
 						update_status("Retrieving data for handheld " & hh_num & "... ")
@@ -525,9 +530,9 @@ send_exit:
                             add_to_audit_trail("Failed to retrieve count file for hh " & hh_dir)
                         End If
                         ' retrieve_failed holds 0 or -1, so Not turns it into a usable boolean. It
-                        ' is never reset between handhelds, so once one handheld fails, later ones
-                        ' are not logged as retrieved either.
+                        ' is this handheld's; an earlier handheld's failure is kept after the log.
                         If Not retrieve_failed Then add_to_audit_trail("Retrieved count for hh " & hh_dir)
+                        retrieve_failed = retrieve_failed Or failed_before
                     End If
                 Next
             Else
@@ -689,8 +694,8 @@ chk_qty_files_err:
 		' Covers handhelds 1 to 50 only. Kill raises error 53 for each file that isn't there, and
 		' the handler resumes past it.
 		For j = 1 To 50
-			Kill(HomeDir & "\HHComms\" & outletdir_PC & hh_prefix & j & "_audit1.txt")
-			Kill(HomeDir & "\HHComms\" & outletdir_PC & hh_prefix & j & "_change1.txt")
+			Kill(HomeDir & "\HHComms\" & outletdir_PC & hh_prefix & j & "_audit.txt")
+			Kill(HomeDir & "\HHComms\" & outletdir_PC & hh_prefix & j & "_change.txt")
             Kill(HomeDir & "\HHComms\" & outletdir_PC & hh_prefix & j & "_money1.txt")
             Kill(HomeDir & "\HHComms\" & outletdir_PC & hh_prefix & j & "_config.txt")
             For i = 0 To 30

@@ -1,4 +1,4 @@
-Module Publics
+Partial Module Publics
     Public LogFile(,) As String
     Public Rowlength As Short
 
@@ -8,14 +8,11 @@ Module Publics
 
     Public OutletStr1 As String
     Public OutletStr2 As String
-    Public OutletID As String
-    Public OutletName As String
     Public Fulloutletname As String
     Public warninggiven As Short
     ''' <summary>
     ''' add_to_audit_trail tags entries "F" when this is True, otherwise "L".
     ''' </summary>
-    Public doing_food As Boolean
     Public doing_bev As Short
     Public doing_wine As Short
     Public Thisdoitall As String
@@ -24,7 +21,6 @@ Module Publics
 
     Public retrospect As Short
     Public bypass_establishment_check As Short
-    Public HomeDir As String
 
     Public location As String
     Public locationdesc As String
@@ -32,7 +28,6 @@ Module Publics
     Public FF_FTP_CLL_Order_File As String
 
     Public HH_File_To_Send As String
-    Public audit_trail_file As String
 
     Public Env As String
     Public EnvVarEi As String

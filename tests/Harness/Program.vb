@@ -3,6 +3,8 @@
 ''' one's: "mono Harness.exe send a b ..." is "StockManager send a b ...". Message boxes are answered
 ''' from HARNESS_ANSWERS (Yes,No,OK,...) and printed as "MSGBOX: text". When the program has not
 ''' ended after HARNESS_SECONDS, the text of its open forms' controls is printed and it exits with 3.
+''' HARNESS_CLICKS (names of controls, comma-separated) are clicked in turn on its window once it is
+''' shown; then the same is printed and it exits with 3, unless the program has ended.
 ''' The program runs in an application domain of its own, as the entry assembly, so that its settings
 ''' come from its own config.
 ''' </summary>
@@ -23,7 +25,7 @@ Module Program
         Next
         OnMessage = Sub(text) Console.WriteLine("MSGBOX: " & text.Replace(vbCr, "").Replace(vbLf, "|"))
         StartAnswering()
-        Dim limit As New Timer With {.Interval = CInt(Val(If(Environment.GetEnvironmentVariable("HARNESS_SECONDS"), "20")) * 1000)}
+        limit = New Timer With {.Interval = CInt(Val(If(Environment.GetEnvironmentVariable("HARNESS_SECONDS"), "20")) * 1000)}
         AddHandler limit.Tick, Sub()
                                    For Each f As Form In Application.OpenForms
                                        Print(f)
@@ -32,12 +34,37 @@ Module Program
                                    Environment.Exit(3)
                                End Sub
         limit.Start()
+        For Each name In (If(Environment.GetEnvironmentVariable("HARNESS_CLICKS"), "")).Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+            clicks.Enqueue(name)
+        Next
+        If clicks.Count > 0 Then
+            AddHandler clicker.Tick, AddressOf ClickNext
+            clicker.Start()
+        End If
         AppDomain.CurrentDomain.ExecuteAssembly(CStr(AppDomain.CurrentDomain.GetData("path")), Environment.GetCommandLineArgs().Skip(1).ToArray())
         Console.WriteLine("ENDED")
     End Sub
 
+    Private limit As Timer
+    Private ReadOnly clicker As New Timer With {.Interval = 1500}
+    Private ReadOnly clicks As New Queue(Of String)
+
+    Private Sub ClickNext(sender As Object, e As EventArgs)
+        Dim window = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not f.Modal)
+        If window Is Nothing Then Exit Sub
+        clicker.Stop()
+        If clicks.Count = 0 Then
+            limit.Interval = 1
+            Exit Sub
+        End If
+        Dim target = window.Controls.Find(clicks.Dequeue(), True)(0)
+        Console.WriteLine("CLICK " & target.Name)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+        clicker.Start()
+    End Sub
+
     Private Sub Print(c As Control)
-        If c.Text <> "" Then Console.WriteLine("TEXT " & c.Name & ": " & c.Text.Replace(vbCr, "").Replace(vbLf, "|"))
+        If c.Text <> "" Then Console.WriteLine("TEXT " & c.Name & ": " & c.Text.Replace(vbCr, "").Replace(vbLf, "|") & If(c.Enabled, "", " [disabled]"))
         For Each child As Control In c.Controls
             Print(child)
         Next
