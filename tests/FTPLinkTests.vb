@@ -23,6 +23,7 @@ Public Class FTPLinkTests
 
     ''' <summary>Writes ftp_server_settings.txt: an SFTP and an FTP row for the local servers.</summary>
     Friend Shared Sub Settings(Optional sftpDefault As Boolean = False, Optional ftpDefault As Boolean = False, Optional passive As Integer = 1, Optional password As String = "ftptest")
+        Directory.CreateDirectory("C:\Stocks8")
         File.WriteAllText("C:\Stocks8\ftp_server_settings.txt",
             $"""Local SFTP"",""127.0.0.1"",{Server.SftpPort},""ftptest"",""{password}"",""/stocks"",{If(sftpDefault, 1, 0)},""{Server.Fingerprint}"",0" & vbCrLf &
             $"""Local FTP"",""127.0.0.1"",{Server.FtpPort},""ftptest"",""{password}"",""/stocks"",{If(ftpDefault, 1, 0)},"""",{passive}" & vbCrLf)

@@ -31,7 +31,7 @@ Public Class ProgramRun
     ''' <summary>A copy of the program's folder whose config edit has rewritten; returns the copy's program.</summary>
     Public Shared Function CopyWithConfig(program As String, edit As Func(Of String, String)) As String
         Dim source = Path.GetDirectoryName(Path.Combine(Root, program))
-        Dim target = Path.Combine(Path.GetTempPath(), "suite-" & Guid.NewGuid().ToString("N"))
+        Dim target = Path.Combine(Path.GetTempPath(), "suite-copy-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(target)
         For Each f In Directory.GetFiles(source)
             File.Copy(f, Path.Combine(target, Path.GetFileName(f)))
