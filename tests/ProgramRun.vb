@@ -10,8 +10,12 @@ Public Class ProgramRun
 
     Public Shared ReadOnly Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
 
-    ''' <summary>Runs program (a path under the repository, or a full path) with args; answers are Yes, No, OK... for its message boxes.</summary>
-    Public Sub New(program As String, args As String, Optional answers As String = "", Optional seconds As Integer = 20, Optional clicks As String = "")
+    ''' <summary>
+    ''' Runs program (a path under the repository, or a full path) with args; answers are Yes, No,
+    ''' OK... for its message boxes; clicks (control names) are clicked once its window is shown,
+    ''' after which it is stopped ("" for none: stopped once it is shown).
+    ''' </summary>
+    Public Sub New(program As String, args As String, Optional answers As String = "", Optional seconds As Integer = 20, Optional clicks As String = Nothing)
         ' The harness runs from the program's folder, so that the program finds what stands beside it.
         Dim harness = Path.Combine(Path.GetDirectoryName(Path.Combine(Root, program)), "Harness.exe")
         File.Copy(Path.Combine(Root, "tests/Harness/bin/Debug/net48/Harness.exe"), harness, True)
@@ -20,7 +24,7 @@ Public Class ProgramRun
         info.EnvironmentVariables("HARNESS_PROGRAM") = Path.Combine(Root, program)
         info.EnvironmentVariables("HARNESS_ANSWERS") = answers
         info.EnvironmentVariables("HARNESS_SECONDS") = CStr(seconds)
-        info.EnvironmentVariables("HARNESS_CLICKS") = clicks
+        If clicks IsNot Nothing Then info.EnvironmentVariables("HARNESS_CLICKS") = If(clicks = "", ",", clicks)
         Using p = Process.Start(info)
             Output = p.StandardOutput.ReadToEnd()
             p.WaitForExit()

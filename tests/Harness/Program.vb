@@ -3,8 +3,8 @@
 ''' one's: "mono Harness.exe send a b ..." is "StockManager send a b ...". Message boxes are answered
 ''' from HARNESS_ANSWERS (Yes,No,OK,...) and printed as "MSGBOX: text". When the program has not
 ''' ended after HARNESS_SECONDS, the text of its open forms' controls is printed and it exits with 3.
-''' HARNESS_CLICKS (names of controls, comma-separated) are clicked in turn on its window once it is
-''' shown; then the same is printed and it exits with 3, unless the program has ended.
+''' HARNESS_CLICKS (names of controls, comma-separated; "," for none) are clicked in turn on its
+''' window once it is shown; then the same is printed and it exits with 3, unless the program has ended.
 ''' The program runs in an application domain of its own, as the entry assembly, so that its settings
 ''' come from its own config.
 ''' </summary>
@@ -37,7 +37,7 @@ Module Program
         For Each name In (If(Environment.GetEnvironmentVariable("HARNESS_CLICKS"), "")).Split({","c}, StringSplitOptions.RemoveEmptyEntries)
             clicks.Enqueue(name)
         Next
-        If clicks.Count > 0 Then
+        If Environment.GetEnvironmentVariable("HARNESS_CLICKS") IsNot Nothing Then
             AddHandler clicker.Tick, AddressOf ClickNext
             clicker.Start()
         End If
