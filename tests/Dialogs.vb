@@ -21,7 +21,7 @@ Public Module Dialogs
     End Sub
 
     Private Sub Answer(sender As Object, e As EventArgs)
-        seen.RemoveWhere(Function(x) Not x.Visible)
+        seen.RemoveWhere(Function(x) x.IsDisposed OrElse Not x.Modal)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal OrElse seen.Contains(f) Then Continue For
             If f.GetType().FullName = "System.Windows.Forms.MessageBox+MessageBoxForm" Then
@@ -32,7 +32,9 @@ Public Module Dialogs
                 f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
             ElseIf OnDialog IsNot Nothing Then
                 seen.Add(f)
-                OnDialog(f)
+                ' posted, so that this timer goes on answering the message boxes the handler opens
+                Dim handler = OnDialog
+                f.BeginInvoke(New MethodInvoker(Sub() handler(f)))
             End If
         Next
     End Sub

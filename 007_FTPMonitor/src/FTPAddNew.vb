@@ -86,7 +86,7 @@ Public Class FTPAddNew
         _newRow(6) = 1
         _dt.Rows.Add(_newRow)
 
-        FTP_settings.save_ftp_settings(_dt, _dt.Rows.Count)
+        FTP_settings.save_ftp_settings(_dt, _dt.Rows.Count - 1)
 
         Me.Close()
 

@@ -83,9 +83,9 @@ errorhandler:
         On Error GoTo errorhandler
 
         ' The writer appends, so the old file must be removed first or rows would pile up.
-        File.Delete(ftpsettingsfile)
+        File.Delete(HomeDir & "\" & settings_file_name)
         atextstreamwriter = _
-            My.Computer.FileSystem.OpenTextFileWriter(ftpsettingsfile, True, System.Text.Encoding.ASCII)
+            My.Computer.FileSystem.OpenTextFileWriter(HomeDir & "\" & settings_file_name, True, System.Text.Encoding.ASCII)
         For idx = 0 To dt.Rows.Count - 1
             row = dt.Rows(idx)
             m_str = """" & row("F1") & """,""" & row("F2") & """," & row("F3") & ",""" & row("F4") & """,""" & row("F5") & """,""" & row("F6") & ""","

@@ -202,7 +202,7 @@ L1:
         End If
 
         newrootNode.Name = topNode.Name
-        newrootNode.Text = topNode.Name
+        newrootNode.Text = topNode.Text
         treeView1.Nodes.Add(newrootNode)
 
         'firstThough, find the food node
