@@ -62,7 +62,7 @@ Err_Handler:
         r_int_val = r_int_val + temp_int_val
         c_int_val = c_int_val + temp_int_val
 
-        day_num = Day(DateValue(datestr))
+        day_num = Microsoft.VisualBasic.Day(DateValue(datestr))
         mon_num = Month(DateValue(datestr))
         year_num = CInt(Microsoft.VisualBasic.Right(Trim(Str(Year(DateValue(datestr)))), 2))
 

@@ -39,7 +39,7 @@ Module FTP_functions
             If DirInfo.Files.Count > 0 Then
                 For i As Integer = 0 To DirInfo.Files.Count - 1
                     mm_bldstr = DirInfo.Files.Item(i).Name
-                    If mm_bldstr > Publics.InstalledMinorVersion Then
+                    If mm_bldstr > Publics.MinorVersion Then
                         new_release_available = True
                     End If
                 Next
@@ -68,7 +68,7 @@ Module FTP_functions
                         files_found += CShort(1)
                     End If
 
-                    If mm_dirname >= Publics.InstalledMinorVersion.Trim And Not mm_dirname.StartsWith(".") Then
+                    If mm_dirname >= Publics.MinorVersion.Trim And Not mm_dirname.StartsWith(".") Then
                         mm_bldstr = mm_dirname
                     End If
                 Next

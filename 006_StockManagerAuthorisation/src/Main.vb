@@ -178,6 +178,7 @@ Friend Class Main
                 ' write an error status file, and quit now.
                 create_status_file(5)
 
+                error_found = True
                 s = "Cannot read StockManager company name."
                 update_status(s)
             End If

@@ -64,7 +64,7 @@ Module Program
     End Sub
 
     Private Sub Print(c As Control)
-        If c.Text <> "" Then Console.WriteLine("TEXT " & c.Name & ": " & c.Text.Replace(vbCr, "").Replace(vbLf, "|") & If(c.Enabled, "", " [disabled]"))
+        If c.Text <> "" Then Console.WriteLine("TEXT " & c.Name & ": " & c.Text.Replace(vbCr, "").Replace(vbLf, "|") & If(c.Enabled, "", " [disabled]") & If(c.Visible, "", " [hidden]"))
         For Each child As Control In c.Controls
             Print(child)
         Next
