@@ -12,6 +12,36 @@ Partial Public Class ChangeBarcode
     End Sub
 
     ''' <summary>
+    ''' Shows the current product (Products(prod_index)) with its six barcodes and factors, and takes
+    ''' the scanner's reads while the form is open.
+    ''' </summary>
+    Private Sub ChangeBarcode_Load(ByVal sender As Object, ByVal e As EventArgs)
+        With Products(prod_index)
+            CodeLabel.Text = .Code
+            SizeDescLabel.Text = .SizeDesc
+            DescLabel.Text = ""
+            TextBoxDescription.Text = .Description
+            Barcode1.Text = CStr(.Barcode1)
+            Barcode2.Text = CStr(.Barcode2)
+            Barcode3.Text = CStr(.Barcode3)
+            Barcode4.Text = CStr(.Barcode4)
+            Barcode5.Text = CStr(.Barcode5)
+            Barcode6.Text = CStr(.Barcode6)
+            Factor1.Text = Format(.BCFactor1, "0.00")
+            Factor2.Text = Format(.BCFactor2, "0.00")
+            Factor3.Text = Format(.BCFactor3, "0.00")
+            Factor4.Text = Format(.BCFactor4, "0.00")
+            Factor5.Text = Format(.BCFactor5, "0.00")
+            Factor6.Text = Format(.BCFactor6, "0.00")
+        End With
+        AddHandler Main.LaserMain.GoodReadEvent, AddressOf LaserChangeBarcode_GoodReadEvent
+    End Sub
+
+    Private Sub ChangeBarcode_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        RemoveHandler Main.LaserMain.GoodReadEvent, AddressOf LaserChangeBarcode_GoodReadEvent
+    End Sub
+
+    ''' <summary>
     ''' This receives keys pressed in any child control because KeyPreview is set on the form, so
     ''' Escape closes the form from any field.
     ''' </summary>

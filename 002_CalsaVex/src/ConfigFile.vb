@@ -115,6 +115,40 @@ ErrorTrap:
     End Function
 
     ''' <summary>
+    ''' Reads line one of an outlet's config file at filename, as Read_Config_File parses it: the
+    ''' outlet name and id, the period start (field 6) and period end (field 7), both month-day-year.
+    ''' Returns False if the file is missing or the line can't be read.
+    ''' </summary>
+    Public Function Read_Config_File_Topline(ByVal filename As String, ByRef name As String, ByRef id As Long, ByRef period_start As Date, ByRef period_end As Date) As Boolean
+        On Error GoTo ErrorTrap
+        If System.IO.File.Exists(filename) Then
+            Dim str1 As String
+            Using Config_Stream As System.IO.StreamReader = System.IO.File.OpenText(filename)
+                str1 = Config_Stream.ReadLine()
+            End Using
+            startpos = 1
+            name = get_parameter(str1, True, False)
+            id = CLng(Val(get_parameter(str1, True, False)))
+            For field As Integer = 3 To 5
+                get_parameter(str1, True, False)
+            Next
+            Dim dates(1) As Date
+            For i As Integer = 0 To 1
+                Dim parts() As String = get_parameter(str1, True, False).Split("-"c)
+                dates(i) = New Date(CInt(parts(2)), CInt(parts(0)), CInt(parts(1)))
+            Next
+            period_start = dates(0)
+            period_end = dates(1)
+            Read_Config_File_Topline = True
+        End If
+
+Finish:
+        Exit Function
+ErrorTrap:
+        Resume Finish
+    End Function
+
+    ''' <summary>
     ''' Keeps line one unchanged and rebuilds the bar and location lines from memory. They are
     ''' written to Temp_Config_File, then copied over Config_File. Returns False if the config is
     ''' missing or an error occurs.

@@ -32,10 +32,10 @@ Public Class SearchOutletForBarcode
         'Populate outlets combobox
         For outlet_index = 1 To OutletsForm.list_count
             'Exclude Outlet_ID = 0 (Set up item) and exclude current outlet (no point searching current outlet)
-            If Not Outlets.Item(OutletsForm.p_index(outlet_index)).Outlet_ID = "0" And Not Outlets.Item(OutletsForm.p_index(outlet_index)).Outlet_ID = outlet_id Then
+            If Not Outlets(OutletsForm.p_index(outlet_index)).Outlet_ID = "0" And Not Outlets(OutletsForm.p_index(outlet_index)).Outlet_ID = outlet_id Then
                 ' Item text is "ID Name". SearchButton_Click takes the ID back as the text before
                 ' the first space, so an ID containing a space would be cut short.
-                OutletsCB.Items.Add(Outlets.Item(OutletsForm.p_index(outlet_index)).Outlet_ID.ToString & " " & Outlets.Item(OutletsForm.p_index(outlet_index)).Outlet_Name)
+                OutletsCB.Items.Add(Outlets(OutletsForm.p_index(outlet_index)).Outlet_ID.ToString & " " & Outlets(OutletsForm.p_index(outlet_index)).Outlet_Name)
             End If
         Next outlet_index
 
