@@ -23,7 +23,7 @@ Public Module Dialogs
     Private Sub Answer(sender As Object, e As EventArgs)
         seen.RemoveWhere(Function(x) x.IsDisposed OrElse Not x.Modal)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal OrElse seen.Contains(f) Then Continue For
+            If Not f.Modal OrElse Not f.Visible OrElse seen.Contains(f) Then Continue For
             If f.GetType().FullName = "System.Windows.Forms.MessageBox+MessageBoxForm" Then
                 seen.Add(f)
                 Dim text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
@@ -34,7 +34,15 @@ Public Module Dialogs
                 seen.Add(f)
                 ' posted, so that this timer goes on answering the message boxes the handler opens
                 Dim handler = OnDialog
-                f.BeginInvoke(New MethodInvoker(Sub() handler(f)))
+                f.BeginInvoke(New MethodInvoker(Sub()
+                                                    Try
+                                                        handler(f)
+                                                    Catch ex As Exception
+                                                        Messages.Add("EXCEPTION in dialog handler: " & ex.ToString())
+                                                        Console.WriteLine(Messages.Last())
+                                                        f.Close()
+                                                    End Try
+                                                End Sub))
             End If
         Next
     End Sub

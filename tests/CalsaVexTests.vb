@@ -1,0 +1,88 @@
+Imports System.IO
+Imports Xunit
+Imports Handheld = CalsaVex.Main
+
+''' <summary>
+''' CalsaVex: its start (the licence check), then behind that check through the program's own
+''' default instance of Main, with an outlet's files made here (layouts in PLAN.md).
+''' </summary>
+<Collection("UI")>
+Public Class CalsaVexTests
+    Private Const Program = "002_CalsaVex/src/bin/Debug/net48/CalsaVex.exe"
+    Private Const Outlet = "\liquor\out1"
+    Private main As Handheld
+
+    Public Sub New()
+        UI.Reset()
+        For Each folder In {"\liquor", "\backup"}
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Next
+        Directory.CreateDirectory(Outlet)
+        Dim today = Now.ToString("MM-dd-yyyy")
+        File.WriteAllLines(Outlet & "\hh_config.txt", {
+            $"""Main Bar"",""1"",1,0,""x"",""{Now.AddDays(-7):MM-dd-yyyy}"",""{today}"",""x"",0,""{today}""",
+            """Bar"",2", """Cellar""", """Shelf"""})
+        File.WriteAllLines(Outlet & "\HH_Products1.TXT", {
+            """listcat"",""Bar"",2,0,0,0,0,0",
+            """LAG01"",""Lager"",""B1"",0,1,1,""Bottle"",1,1,0,5,0,0,0,3.5,True,5012345678900,1,0,1,0,1,0,1,0,1,0,1,0,0,0,1",
+            """WIN01"",""Red wine"",""B2"",2020,2,1,""Bottle"",1,1,0,2,0,0,0,20,True,5000000000017,6,0,1,0,1,0,1,0,1,0,1,0,0,0,1"})
+    End Sub
+
+    ''' <summary>Main as the program has it once the licence check has passed (Main_Load's next steps).</summary>
+    Private Sub BehindTheLicenceCheck()
+        UI.Run(Sub()
+                   main = CalsaVex.My.MyProject.Forms.Main
+                   main.LaserMain = New datalogic.datacapture.Laser()
+                   main.LaserMain.Init()
+                   AddHandler main.LaserMain.GoodReadEvent, AddressOf main.LaserMain_GoodReadEvent
+               End Sub)
+    End Sub
+
+    Private Sub SelectOutlet(index As Integer)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim outlets = DirectCast(dialog, CalsaVex.OutletsForm)
+                               outlets.Outlet_List.SelectedIndex = index
+                               GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(outlets.SelectButton, {EventArgs.Empty})
+                           End Sub
+        UI.Run(Sub() GetType(Handheld).GetMethod("OutletsButton_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {Nothing, Nothing}))
+        Dialogs.OnDialog = Nothing
+    End Sub
+
+    <Fact>
+    Public Sub Start_WithNoAuthorisationFile_SaysSoAndEnds()
+        Dim run = New ProgramRun(Program, "", seconds:=20)
+
+        Assert.False(run.Ended)
+        Assert.NotEqual(3, run.ExitCode)
+        Assert.Matches("^Authorisation file not found\|\|ID \S+\|\|Call Welvenex Technology$", run.Messages.Single())
+    End Sub
+
+    <Fact>
+    Public Sub SelectOutlet_ReadsItsFilesAndStartsTheAuditTrail()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+
+        Assert.Equal(1, CalsaVex.Publics.outlet_id)
+        Assert.Equal("Main Bar", CalsaVex.Publics.outlet_name)
+        Assert.Equal("Cellar", CalsaVex.Publics.Location_Name)
+        Assert.Equal("Lager", CalsaVex.Publics.Products(1).Description)
+        Assert.True(File.Exists(Outlet & "\flag.txt"))
+        Assert.Contains("Main Bar, Bar, Cellar", File.ReadAllText(Outlet & "\hh_audit.txt"))
+        Assert.True(main.CountButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub CountByScan_WritesTheCountLine()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim entry = DirectCast(dialog, CalsaVex.ItemsUnits)
+                               entry.Items.Text = "3"
+                               entry.Process_Items()
+                           End Sub
+
+        UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
+
+        Assert.Contains("""LAG01"",3,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
+    End Sub
+End Class
