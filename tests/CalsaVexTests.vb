@@ -42,7 +42,7 @@ Public Class CalsaVexTests
         Dialogs.OnDialog = Sub(dialog)
                                Dim outlets = DirectCast(dialog, CalsaVex.OutletsForm)
                                outlets.Outlet_List.SelectedIndex = index
-                               GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(outlets.SelectButton, {EventArgs.Empty})
+                               UI.Click(outlets.SelectButton)
                            End Sub
         UI.Run(Sub() GetType(Handheld).GetMethod("OutletsButton_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {Nothing, Nothing}))
         Dialogs.OnDialog = Nothing

@@ -34,9 +34,6 @@ Public Class FTPMonitorTests
                End Sub)
     End Sub
 
-    Private Shared Sub Click(c As Control)
-        UI.Run(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty}))
-    End Sub
 
     Private Function Node(ParamArray path As String()) As TreeNode
         Dim nodes = form.TreeView1.Nodes
@@ -70,7 +67,7 @@ Public Class FTPMonitorTests
     <Fact>
     Public Sub Refresh_ShowsTheTreeInColoursAndTellsWhatIsNew()
         Start()
-        Click(form.Image1)
+        UI.Click(form.Image1)
 
         Assert.Equal("Local FTP", form.TreeView1.Nodes(0).Text)
         Assert.Equal(Color.Red, Node("Local FTP", "Food", " Grill (3)").ForeColor)
@@ -82,10 +79,10 @@ Public Class FTPMonitorTests
         Assert.Contains(Dialogs.Messages, Function(m) m.StartsWith("Handheld 2 returned the count at "))
         Assert.Contains(Dialogs.Messages, Function(m) m.StartsWith("Handheld 4 retrieved product files at "))
 
-        Click(form.Image1)
+        UI.Click(form.Image1)
         Assert.Equal(3, Dialogs.Messages.Count)
         Server.Put("/mon/liquor/from_handheld/out1/5/hh_count1.txt")
-        Click(form.Image1)
+        UI.Click(form.Image1)
         Assert.Equal(4, Dialogs.Messages.Count)
         Assert.StartsWith("Handheld 5 returned the count at ", Dialogs.Messages.Last())
         Assert.Equal(Color.Green, Node("Local FTP", "Liquor", " Main Bar (1)", "5").ForeColor)
@@ -99,9 +96,9 @@ Public Class FTPMonitorTests
                                    Dim setup = DirectCast(dialog, FTPMonitor.FTPSetup)
                                    Assert.Equal("Local FTP", setup.ServerNameCB.Text)
                                    Assert.Equal("/mon", setup.FTPStartFolder.Text)
-                                   Click(setup.AddNewButton)
+                                   UI.Click(setup.AddNewButton)
                                    Dialogs.Answers.Enqueue(DialogResult.No)
-                                   Click(setup.CloseButton)
+                                   UI.Click(setup.CloseButton)
                                Else
                                    Dim add = DirectCast(dialog, FTPMonitor.FTPAddNew)
                                    add.FTPServerName.Text = "Second FTP"
@@ -110,11 +107,11 @@ Public Class FTPMonitorTests
                                    add.FTPUsername.Text = "ftptest"
                                    add.FTPPassword.Text = "ftptest"
                                    add.FTPStartFolder.Text = "mon/liquor/"
-                                   Click(add.OKButton)
+                                   UI.Click(add.OKButton)
                                End If
                            End Sub
 
-        Click(form.FTPSetupButton)
+        UI.Click(form.FTPSetupButton)
 
         Assert.Equal($"""Second FTP"",""127.0.0.1"",{Server.FtpPort},""ftptest"",""ftptest"",""/mon/liquor"",1", File.ReadAllLines(Settings)(2))
         Assert.EndsWith(",0", File.ReadAllLines(Settings)(1))
@@ -130,13 +127,13 @@ Public Class FTPMonitorTests
                                setup.ServerNameCB.SelectedIndex = 0
                                GetType(ComboBox).GetMethod("OnDropDownClosed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(setup.ServerNameCB, {EventArgs.Empty})
                                Dialogs.Answers.Enqueue(DialogResult.Yes)
-                               Click(setup.DeleteButton)
+                               UI.Click(setup.DeleteButton)
                                setup.FTPStartFolder.Text = "/mon/food"
                                Dialogs.Answers.Enqueue(DialogResult.Yes)
-                               Click(setup.CloseButton)
+                               UI.Click(setup.CloseButton)
                            End Sub
 
-        Click(form.FTPSetupButton)
+        UI.Click(form.FTPSetupButton)
 
         Assert.Equal("Are you sure you want to delete Other (127.0.0.1)?", Dialogs.Messages(0))
         Assert.Equal({$"""Local FTP"",""127.0.0.1"",{Server.FtpPort},""ftptest"",""ftptest"",""/mon/food"",1"}, File.ReadAllLines(Settings))
@@ -149,20 +146,20 @@ Public Class FTPMonitorTests
         Start()
         Dialogs.OnDialog = Sub(dialog)
                                DirectCast(dialog, FTPMonitor.Options).StocksPath.Text = "C:\Stocks9"
-                               Click(DirectCast(dialog, FTPMonitor.Options).CloseButton)
+                               UI.Click(DirectCast(dialog, FTPMonitor.Options).CloseButton)
                            End Sub
-        Click(form.OptionsButton)
+        UI.Click(form.OptionsButton)
         Assert.Equal("C:\Stocks9", FTPMonitor.Publics.HomeDir)
         Dim before = File.ReadAllText(Settings)
         Dialogs.OnDialog = Sub(dialog)
                                Dialogs.Answers.Enqueue(DialogResult.Yes)
-                               Click(DirectCast(dialog, FTPMonitor.FTPSetup).CloseButton)
+                               UI.Click(DirectCast(dialog, FTPMonitor.FTPSetup).CloseButton)
                            End Sub
-        Click(form.FTPSetupButton)
+        UI.Click(form.FTPSetupButton)
         Assert.Equal(before, File.ReadAllText(Settings))
         Assert.StartsWith("""localhost""", File.ReadAllText("C:\Stocks9\ftp_server_settings.txt"))
 
-        Click(form.QuitButton)
+        UI.Click(form.QuitButton)
 
         Assert.True(form.IsDisposed)
         Assert.Equal("C:\Stocks9", File.ReadAllLines("C:\Stocks8\link.txt")(0))
@@ -171,7 +168,7 @@ Public Class FTPMonitorTests
     <Fact>
     Public Sub Minimise_GoesToTheTrayAndRefreshesEvery20Seconds()
         Start()
-        Click(form.Image1)
+        UI.Click(form.Image1)
         UI.Run(Sub() form.WindowState = FormWindowState.Minimized)
 
         Assert.True(UI.WaitFor(Function() Not form.Visible AndAlso form.Timer1.Enabled))

@@ -25,9 +25,6 @@ Public Class FTPSetupTests
                End Sub)
     End Sub
 
-    Private Sub Click(c As Control)
-        UI.Run(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty}))
-    End Sub
 
     Private Shared Function Lines() As String()
         Return File.ReadAllLines(SettingsFile)
@@ -44,7 +41,7 @@ Public Class FTPSetupTests
         Assert.True(form.PassiveCheckBox.Checked)
         UI.Run(Sub() form.FTPPort.Text = "2122")
         Dialogs.Answers.Enqueue(DialogResult.Yes)
-        Click(form.CloseButton)
+        UI.Click(form.CloseButton)
 
         Assert.Equal({"Save your changes?"}, Dialogs.Messages)
         Assert.Equal($"""Local SFTP"",""127.0.0.1"",{Server.SftpPort},""ftptest"",""ftptest"",""/stocks"",1,""{Server.Fingerprint}"",""0""", Lines()(0))
@@ -58,24 +55,24 @@ Public Class FTPSetupTests
                                dialog.Controls.OfType(Of TextBox).First().Text = "Backup server"
                                dialog.AcceptButton.PerformClick()
                            End Sub
-        Click(form.AddNewButton)
+        UI.Click(form.AddNewButton)
 
         Assert.Equal("Backup server", form.ServerNameCB.Text)
         Assert.Equal("""Backup server"","""",0,"""","""","""",0,"""",""1""", Lines()(2))
         Dialogs.Answers.Enqueue(DialogResult.No)
-        Click(form.CloseButton)
+        UI.Click(form.CloseButton)
 
         Assert.Equal(2, Lines().Length)
     End Sub
 
     <Fact>
     Public Sub AddHosted_AddsItsRowOnceAndSavesOnlyItsStartFolder()
-        Click(form.AddWelvenexButton)
+        UI.Click(form.AddWelvenexButton)
         Assert.False(form.FTPAddress.Enabled)
         UI.Run(Sub() form.FTPStartFolder.Text = "/outlets")
-        Click(form.AddWelvenexButton)
+        UI.Click(form.AddWelvenexButton)
         Dialogs.Answers.Enqueue(DialogResult.Yes)
-        Click(form.CloseButton)
+        UI.Click(form.CloseButton)
 
         Assert.Equal({"You have already added settings for the Welvenex server.", "Save your changes?"}, Dialogs.Messages)
         Assert.Equal("""Welvenex Hosted"","""",0,"""","""",""/outlets"",0,"""",""0""", Lines()(2))
@@ -84,10 +81,10 @@ Public Class FTPSetupTests
     <Fact>
     Public Sub DeleteAndMakeDefault_RewriteTheDefaultFlag()
         Pick(1)
-        Click(form.TestButton)
-        Click(form.DefaultCheckBox)
+        UI.Click(form.TestButton)
+        UI.Click(form.DefaultCheckBox)
         Dialogs.Answers.Enqueue(DialogResult.Yes)
-        Click(form.CloseButton)
+        UI.Click(form.CloseButton)
         Assert.EndsWith(",0,""" & Server.Fingerprint & """,""0""", Lines()(0))
         Assert.EndsWith(",1,"""",""1""", Lines()(1))
 
@@ -97,7 +94,7 @@ Public Class FTPSetupTests
                End Sub)
         Assert.Equal("Local FTP", form.ServerNameCB.Text)
         Dialogs.Answers.Enqueue(DialogResult.Yes)
-        Click(form.DeleteButton)
+        UI.Click(form.DeleteButton)
 
         Assert.StartsWith("Are you sure you want to delete Local FTP (127.0.0.1)?", Dialogs.Messages.Last())
         Assert.Equal({"Local SFTP"}, Lines().Select(Function(l) l.Split(","c)(0).Trim(""""c)))
@@ -106,14 +103,14 @@ Public Class FTPSetupTests
 
     <Fact>
     Public Sub Test_SaysWhetherTheSettingsOnScreenWork()
-        Click(form.TestButton)
+        UI.Click(form.TestButton)
         UI.Run(Sub() form.FTPPassword.Text = "wrong")
-        Click(form.TestButton)
+        UI.Click(form.TestButton)
         UI.Run(Sub()
                    form.FTPPassword.Text = "ftptest"
                    form.FTPStartFolder.Text = "/missing"
                End Sub)
-        Click(form.TestButton)
+        UI.Click(form.TestButton)
 
         Assert.Equal({"Settings OK", "Address, Port, Username or Password is incorrect", "Start folder is incorrect"}, Dialogs.Messages)
     End Sub

@@ -11,9 +11,6 @@ Public Class SmlaunchTests
         End Get
     End Property
 
-    Private Shared Sub Click(b As Button)
-        UI.Run(Sub() b.PerformClick())
-    End Sub
 
     ' A program file as the Access stand-in of the tries: a small executable that notes it was started.
     Friend Shared Sub MakeProgram(path As String, marker As String)
@@ -53,7 +50,7 @@ Public Class SmlaunchTests
         If File.Exists("C:\Stocks8\Stock_Manager.accde") Then File.Delete("C:\Stocks8\Stock_Manager.accde")
         MakeProgram("C:\Stocks8\progbackup\Stock_Manager.accde", marker)
 
-        Click(Form.SMButton)
+        UI.Click(Form.SMButton)
 
         Assert.True(File.Exists("C:\Stocks8\Stock_Manager.accde"))
         Assert.True(File.Exists(marker), "program not started")
@@ -65,7 +62,7 @@ Public Class SmlaunchTests
         File.Delete("C:\Stocks8\Group_Reports.accde")
         File.Delete("C:\Stocks8\progbackup\Group_Reports.accde")
 
-        Click(Form.GroupButton)
+        UI.Click(Form.GroupButton)
 
         Assert.Contains(Dialogs.Messages, Function(m) m.StartsWith("Program file not found") AndAlso m.Contains("Group_Reports.accde"))
     End Sub
@@ -76,7 +73,7 @@ Public Class SmlaunchTests
         File.Delete(marker)
         MakeProgram("C:\Stocks8\rustdesk.exe", marker)
 
-        Click(Form.TVButton)
+        UI.Click(Form.TVButton)
 
         For i = 1 To 50
             If File.Exists(marker) Then Exit For
@@ -93,7 +90,7 @@ Public Class SmlaunchTests
                    smlaunch.My.Settings.height = 0
                End Sub)
 
-        Click(Form.MinimiseButton)
+        UI.Click(Form.MinimiseButton)
 
         Assert.True(UI.WaitFor(Function() Form.WindowState = FormWindowState.Minimized))
         UI.Run(Sub() smlaunch.My.Settings.Reload())

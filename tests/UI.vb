@@ -43,6 +43,11 @@ Public Module UI
         Return result
     End Function
 
+    ''' <summary>Clicks c as a user does (its Click event through OnClick), on the UI thread.</summary>
+    Public Sub Click(c As Control)
+        Run(Sub() GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty}))
+    End Sub
+
     ''' <summary>Clears what earlier tests left: messages, answers, dialog handler.</summary>
     Public Sub Reset()
         Messages.Clear()
