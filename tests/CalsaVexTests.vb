@@ -85,4 +85,42 @@ Public Class CalsaVexTests
 
         Assert.Contains("""LAG01"",3,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
     End Sub
+
+    <Fact>
+    Public Sub Outlets_NoneSaysSo_NoneButABackupIsPowerOffAndRestoresThem()
+        ' The handheld's programs run from its root, where backup\liquor is \backup\liquor.
+        Dim folder = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Drive.Linux("C:\")
+        Directory.CreateDirectory("\backup\liquor")
+        Directory.Move(Outlet, "\backup\liquor\out1")
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+
+        Assert.Equal("Power off detected, restoring all outlets", Dialogs.Messages(0))
+        Assert.True(File.Exists(Outlet & "\hh_config.txt"))
+        Assert.Equal(1, CalsaVex.Publics.outlet_id)
+
+        Directory.Delete("\liquor", True)
+        Directory.Delete("\backup", True)
+        Dialogs.OnDialog = Sub(dialog) dialog.Close()
+        UI.Run(Sub() Call New CalsaVex.OutletsForm().ShowDialog())
+        Environment.CurrentDirectory = folder
+        Assert.StartsWith("There are no outlets loaded", Dialogs.Messages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub Exit_WarnsOfUncountedLocationsAndEndsTheAuditTrail()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dialogs.Answers.Enqueue(DialogResult.Yes)
+        Dialogs.Answers.Enqueue(DialogResult.Yes)
+        Dim closing As New System.ComponentModel.CancelEventArgs()
+
+        UI.Run(Sub() GetType(Handheld).GetMethod("Main_Closing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, closing}))
+
+        Assert.False(closing.Cancel)
+        Assert.Equal("No counts made for multiple locations. Do you still want to exit?", Dialogs.Messages(0))
+        Assert.Equal("Are you sure you want to exit?", Dialogs.Messages(1))
+        Assert.Contains("Audit End", File.ReadAllText(Outlet & "\hh_audit.txt"))
+    End Sub
 End Class

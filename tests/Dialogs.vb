@@ -23,7 +23,9 @@ Public Module Dialogs
     Private Sub Answer(sender As Object, e As EventArgs)
         seen.RemoveWhere(Function(x) x.IsDisposed OrElse Not x.Modal)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not f.Modal OrElse Not f.Visible OrElse seen.Contains(f) Then Continue For
+            ' a dialog is answered once shown, its Load done (Mono's Form keeps that in shown_raised)
+            If Not f.Modal OrElse Not f.Visible OrElse seen.Contains(f) OrElse
+                Not CBool(GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)) Then Continue For
             If f.GetType().FullName = "System.Windows.Forms.MessageBox+MessageBoxForm" Then
                 seen.Add(f)
                 Dim text = CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
