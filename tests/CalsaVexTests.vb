@@ -24,7 +24,7 @@ Public Class CalsaVexTests
             """Bar"",2", """Cellar""", """Shelf"""})
         File.WriteAllLines(Outlet & "\HH_Products1.TXT", {
             """listcat"",""Bar"",2,0,0,0,0,0",
-            """LAG01"",""Lager"",""B1"",0,1,1,""Bottle"",1,1,0,5,0,0,0,3.5,True,5012345678900,1,0,1,0,1,0,1,0,1,0,1,0,0,0,1",
+            """LAG01"",""Lager"",""B1"",0,1,1,""Bottle"",1,1,0,5,0,0,0,3.5,True,5012345678900,1,0,1,0,1,0,1,0,1,0,1,400,1100,0,1",
             """WIN01"",""Red wine"",""B2"",2020,2,1,""Bottle"",1,1,0,2,0,0,0,20,True,5000000000017,6,0,1,0,1,0,1,0,1,0,1,0,0,0,1"})
     End Sub
 
@@ -122,5 +122,32 @@ Public Class CalsaVexTests
         Assert.Equal("No counts made for multiple locations. Do you still want to exit?", Dialogs.Messages(0))
         Assert.Equal("Are you sure you want to exit?", Dialogs.Messages(1))
         Assert.Contains("Audit End", File.ReadAllText(Outlet & "\hh_audit.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub Weigh_TheScalesWeightCountsTheOpenBottle()
+        ' The scale stand-in: the frame the scale sends, in the file named like the port, in the handheld's root.
+        File.WriteAllText("\COM1", "ST,GS     750 g" & vbCrLf)
+        Dim folder = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Drive.Linux("C:\")
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        UI.Run(Sub()
+                   ' as Main_Load opens COM1 once the licence check has passed
+                   main.port1 = Activator.CreateInstance(GetType(Handheld).GetField("port1").FieldType, "COM1")
+                   AddHandler main.port1.DataReceived, AddressOf main.DataReceivedHandler1
+               End Sub)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim entry = DirectCast(dialog, CalsaVex.ItemsUnits)
+                               UI.Click(entry.GramButton)
+                               Assert.Equal("0.5", entry.Items.Text)
+                               entry.Process_Items()
+                           End Sub
+
+        UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
+        Environment.CurrentDirectory = folder
+
+        Assert.Empty(Dialogs.Messages)
+        Assert.Contains("""LAG01"",0,500", File.ReadAllText(Outlet & "\hh_count1.txt"))
     End Sub
 End Class
