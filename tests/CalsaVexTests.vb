@@ -24,7 +24,7 @@ Public Class CalsaVexTests
             """Bar"",2", """Cellar""", """Shelf"""})
         File.WriteAllLines(Outlet & "\HH_Products1.TXT", {
             """listcat"",""Bar"",2,0,0,0,0,0",
-            """LAG01"",""Lager"",""B1"",0,1,1,""Bottle"",1,1,0,5,0,0,0,3.5,True,5012345678900,1,0,1,0,1,0,1,0,1,0,1,400,1100,0,1",
+            """LAG01"",""Lager"",""B1"",0,1,1,""Bottle"",1,1,0,5,0,0,0,3.5,True,5012345678900,1,5012345678917,1.5,0,1,0,1,0,1,0,1,400,1100,0,1",
             """WIN01"",""Red wine"",""B2"",2020,2,1,""Bottle"",1,1,0,2,0,0,0,20,True,5000000000017,6,0,1,0,1,0,1,0,1,0,1,0,0,0,1"})
     End Sub
 
@@ -149,5 +149,17 @@ Public Class CalsaVexTests
 
         Assert.Empty(Dialogs.Messages)
         Assert.Contains("""LAG01"",0,500", File.ReadAllText(Outlet & "\hh_count1.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub SingleScan_CountsAPackFactorAsPacksDoes()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        UI.Run(Sub() GetType(Handheld).GetMethod("Main_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, New KeyEventArgs(Keys.F4)}))
+        Assert.True(main.singlescan)
+
+        UI.Run(Sub() main.LaserMain.Scan("5012345678917"))
+
+        Assert.Contains("""LAG01"",1,500", File.ReadAllText(Outlet & "\hh_count1.txt"))
     End Sub
 End Class

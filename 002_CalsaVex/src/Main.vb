@@ -520,12 +520,13 @@ Errorhandler:
                     Publics.new_items_multiplier = 1
                     ' A packaging barcode's factor splits into whole items and a fraction of
                     ' SizeNumber units. Example: SizeNumber 700 with factor 2.5 gives 2 items and
-                    ' 350 units. When SizeNumber is 1, the whole factor goes to items.
+                    ' 350 units. When SizeNumber is 1, the whole part goes to items, the fraction to thousandths.
                     If bcfactor <> 1 Then
                         'a packaging barcode was scaned
                         If Products(Publics.prod_index).SizeNumber = 1 Then
-                            new_Items = 1 * bcfactor 'sold by units
-                            new_Units = 0
+                            ' A fractional factor keeps its fraction in thousandths, as Packs does.
+                            new_Items = Fix(bcfactor) 'sold by units
+                            new_Units = (bcfactor - new_Items) * 1000
                         Else
                             new_Units = Publics.Products(Publics.prod_index).SizeNumber * (bcfactor - Math.Floor(bcfactor))
                             new_Items = 1 * Math.Floor(bcfactor)
