@@ -162,4 +162,44 @@ Public Class CalsaVexTests
 
         Assert.Contains("""LAG01"",1,500", File.ReadAllText(Outlet & "\hh_count1.txt"))
     End Sub
+
+    Private Sub CountOne()
+        Dialogs.OnDialog = Sub(dialog)
+                               DirectCast(dialog, CalsaVex.ItemsUnits).Items.Text = "1"
+                               DirectCast(dialog, CalsaVex.ItemsUnits).Process_Items()
+                           End Sub
+        UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
+    End Sub
+
+    <Fact>
+    Public Sub CountCheck_ShowsTheCountsSinceTheLastResetAndZCResets()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne()
+        CountOne()
+        UI.Click(main.CountButton)
+        UI.Click(main.ZeroCountButton)
+        CountOne()
+        UI.Click(main.CountButton)
+
+        Assert.Equal({"Number of counts" & vbLf & vbLf & "2", "Number of counts" & vbLf & vbLf & "1"}, Dialogs.Messages)
+        Dim audit = File.ReadAllText(Outlet & "\hh_audit.txt")
+        Assert.Matches("Count Check 2[\s\S]*Count Check Reset[\s\S]*Count Check 1", audit)
+    End Sub
+
+    <Fact>
+    Public Sub UnknownBarcode_OpensTheUnknownBarcodeForm()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim shown As Form = Nothing
+        Dialogs.OnDialog = Sub(dialog)
+                               shown = dialog
+                               dialog.Close()
+                           End Sub
+
+        UI.Run(Sub() main.LaserMain.Scan("9999999999999"))
+
+        Assert.IsType(Of CalsaVex.UnknownBarcodeForm)(shown)
+        Assert.Equal("9999999999999", CalsaVex.My.MyProject.Forms.UnknownBarcodeForm.barcode)
+    End Sub
 End Class
