@@ -84,6 +84,8 @@ Public Class CalsaVexTests
         UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
 
         Assert.Contains("""LAG01"",3,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
+        Assert.Equal(File.ReadAllText(Outlet & "\hh_count1.txt"), File.ReadAllText(Outlet & "\hh_count1b.txt"))
+        Assert.Contains("""LAG01"",3,0", File.ReadAllText("\backup\liquor\out1\hh_count1.txt"))
     End Sub
 
     <Fact>
@@ -201,5 +203,20 @@ Public Class CalsaVexTests
 
         Assert.IsType(Of CalsaVex.UnknownBarcodeForm)(shown)
         Assert.Equal("9999999999999", CalsaVex.My.MyProject.Forms.UnknownBarcodeForm.barcode)
+    End Sub
+
+    <Fact>
+    Public Sub CountByPackBarcode_CountsPacksTimesTheFactor()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim packs = DirectCast(dialog, CalsaVex.Packs)
+                               packs.Items.Text = "2"
+                               packs.Process_Items()
+                           End Sub
+
+        UI.Run(Sub() main.LaserMain.Scan("5000000000017"))
+
+        Assert.Contains("""WIN01"",12,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
     End Sub
 End Class
