@@ -219,4 +219,32 @@ Public Class CalsaVexTests
 
         Assert.Contains("""WIN01"",12,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
     End Sub
+
+    Private Sub Enter(box As TextBox, text As String)
+        UI.Run(Sub()
+                   box.Text = text
+                   GetType(Handheld).GetMethod(box.Name & "_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {box, New KeyEventArgs(Keys.Enter)})
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CountByTypedBarcodeOrCode_AndEnterOnAnEmptyBoxRecountsTheLastProduct()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim entries = 0
+        Dialogs.OnDialog = Sub(dialog)
+                               entries += 1
+                               DirectCast(dialog, CalsaVex.ItemsUnits).Items.Text = CStr(entries)
+                               DirectCast(dialog, CalsaVex.ItemsUnits).Process_Items()
+                           End Sub
+
+        Enter(main.Barcode, "5012345678900")
+        Enter(main.ProductCode, "win01")
+        Enter(main.ProductCode, "")
+
+        Dim counts = File.ReadAllText(Outlet & "\hh_count1.txt")
+        Assert.Equal(3, entries)
+        Assert.Contains("""LAG01"",1,0", counts)
+        Assert.Contains("""WIN01"",5,0", counts)
+    End Sub
 End Class
