@@ -402,11 +402,15 @@ Partial Friend Class Main_Renamed
 
         is_prog_running = False
         For Each pr In System.Diagnostics.Process.GetProcesses
-            If pr.ProcessName.ToUpper = "MSACCESS" Then
-                If pr.MainWindowTitle.ToUpper.Contains(prog_titles(progid).ToUpper) Then
-                    is_prog_running = True
+            ' A process that ends while the list is read has no name any more; it isn't running.
+            Try
+                If pr.ProcessName.ToUpper = "MSACCESS" Then
+                    If pr.MainWindowTitle.ToUpper.Contains(prog_titles(progid).ToUpper) Then
+                        is_prog_running = True
+                    End If
                 End If
-            End If
+            Catch ex As InvalidOperationException
+            End Try
         Next pr
 
     End Function
