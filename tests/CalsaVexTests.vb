@@ -247,4 +247,30 @@ Public Class CalsaVexTests
         Assert.Contains("""LAG01"",1,0", counts)
         Assert.Contains("""WIN01"",5,0", counts)
     End Sub
+
+    <Fact>
+    Public Sub Outlets_AfterClearingTheCurrentOutletAnotherOnePickedIsLoaded()
+        Directory.CreateDirectory("\liquor\out2")
+        For Each name In {"hh_config.txt", "HH_Products1.TXT"}
+            File.WriteAllText("\liquor\out2\" & name, File.ReadAllText(Outlet & "\" & name).Replace("""Main Bar"",""1""", """Zed Bar"",""2"""))
+        Next
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne()
+        Dialogs.Answers.Enqueue(DialogResult.Yes)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim outlets = DirectCast(dialog, CalsaVex.OutletsForm)
+                               outlets.Outlet_List.SelectedIndex = 0
+                               UI.Click(outlets.ClearButton)
+                               outlets.Outlet_List.SelectedIndex = 1
+                               UI.Click(outlets.SelectButton)
+                           End Sub
+
+        UI.Run(Sub() GetType(Handheld).GetMethod("OutletsButton_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {Nothing, Nothing}))
+
+        Assert.True(Dialogs.Messages(0).StartsWith("This will clear the count and audit trail for") AndAlso Dialogs.Messages(0).Contains("Main Bar"), Dialogs.Messages(0))
+        Assert.False(File.Exists(Outlet & "\hh_count1.txt"))
+        Assert.Equal(2, CalsaVex.Publics.outlet_id)
+        Assert.Equal("Zed Bar", CalsaVex.Publics.outlet_name)
+    End Sub
 End Class

@@ -1190,9 +1190,9 @@ Errorhandler:
         a.Dispose()
         a = Nothing
         Application.DoEvents()
-        ' reloadOutlet reloads the current outlet. If loading fails with no outlet selected, the
-        ' application exits.
-        If reloadOutlet Then selected_outlet_id = outlet_id
+        ' reloadOutlet reloads the current outlet unless another one was picked. If loading fails
+        ' with no outlet selected, the application exits.
+        If reloadOutlet And selected_outlet_id = 0 Then selected_outlet_id = outlet_id
         If Not Load_Outlet() Then
             If outlet_id = 0 Then
                 Application.Exit()
