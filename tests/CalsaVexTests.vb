@@ -273,4 +273,20 @@ Public Class CalsaVexTests
         Assert.Equal(2, CalsaVex.Publics.outlet_id)
         Assert.Equal("Zed Bar", CalsaVex.Publics.outlet_name)
     End Sub
+
+    <Fact>
+    Public Sub SelectOutlet_ContinuesAnExistingCountAndWarnsOfAPeriodEndFarFromToday()
+        Dim config = File.ReadAllLines(Outlet & "\hh_config.txt")
+        config(0) = config(0).Replace($"""{Now:MM-dd-yyyy}"",""x""", """01-31-2020"",""x""")
+        File.WriteAllLines(Outlet & "\hh_config.txt", config)
+        File.WriteAllText(Outlet & "\hh_count1.txt", """WIN01"",4,0" & vbCrLf)
+        File.Copy(Outlet & "\hh_count1.txt", Outlet & "\hh_count1b.txt")
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+
+        Assert.StartsWith("Period end date : 31-1-2020", Dialogs.Messages(0))
+        Assert.Equal("Continuing the count", Dialogs.Messages(1))
+        Assert.Equal(4, CalsaVex.Publics.Products(2).CloseItems)
+        Assert.Contains("Old Count file read", File.ReadAllText(Outlet & "\hh_audit.txt"))
+    End Sub
 End Class
