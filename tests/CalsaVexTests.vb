@@ -75,13 +75,7 @@ Public Class CalsaVexTests
     Public Sub CountByScan_WritesTheCountLine()
         BehindTheLicenceCheck()
         SelectOutlet(0)
-        Dialogs.OnDialog = Sub(dialog)
-                               Dim entry = DirectCast(dialog, CalsaVex.ItemsUnits)
-                               entry.Items.Text = "3"
-                               entry.Process_Items()
-                           End Sub
-
-        UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
+        CountOne("3")
 
         Assert.Contains("""LAG01"",3,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
         Assert.Equal(File.ReadAllText(Outlet & "\hh_count1.txt"), File.ReadAllText(Outlet & "\hh_count1b.txt"))
@@ -165,9 +159,10 @@ Public Class CalsaVexTests
         Assert.Contains("""LAG01"",1,500", File.ReadAllText(Outlet & "\hh_count1.txt"))
     End Sub
 
-    Private Sub CountOne()
+    ''' <summary>Scans the lager's barcode and enters items in ItemsUnits.</summary>
+    Private Sub CountOne(Optional items As String = "1")
         Dialogs.OnDialog = Sub(dialog)
-                               DirectCast(dialog, CalsaVex.ItemsUnits).Items.Text = "1"
+                               DirectCast(dialog, CalsaVex.ItemsUnits).Items.Text = items
                                DirectCast(dialog, CalsaVex.ItemsUnits).Process_Items()
                            End Sub
         UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
