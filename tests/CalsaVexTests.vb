@@ -284,4 +284,22 @@ Public Class CalsaVexTests
         Assert.Equal(4, CalsaVex.Publics.Products(2).CloseItems)
         Assert.Contains("Old Count file read", File.ReadAllText(Outlet & "\hh_audit.txt"))
     End Sub
+
+    <Fact>
+    Public Sub ItemsUnits_TakesDecimalsMultipliersAndKilograms()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne("2.5")
+        CountOne("3x6")
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim entry = DirectCast(dialog, CalsaVex.ItemsUnits)
+                               entry.Items.Text = "0.75"
+                               UI.Click(entry.KiloButton)
+                               entry.Process_Items()
+                           End Sub
+        UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
+
+        ' 2.5 + 3 x 6 + (750 g between 400 g empty and 1100 g full: 0.5) = 21 items
+        Assert.Contains("""LAG01"",21,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
+    End Sub
 End Class
