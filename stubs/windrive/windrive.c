@@ -102,12 +102,6 @@ static const char *map(const char *path, char *buf)
     return buf;
 }
 
-static int is_mapped(const char *path)
-{
-    char buf[PATH_MAX];
-    return map(path, buf) != path;
-}
-
 static void make_parents(const char *p)
 {
     char buf[PATH_MAX];
@@ -159,8 +153,10 @@ int execve(const char *path, char *const a[], char *const e[]) { REAL(execve); M
 int execvp(const char *path, char *const a[]) { REAL(execvp); MAP1(path); return real_execvp(path, a); }
 int mkdir(const char *path, mode_t m)
 {
+    const char *given = path;
     REAL(mkdir);
-    if (is_mapped(path)) { MAP1(path); make_parents(path); return real_mkdir(path, m); }
+    MAP1(path);
+    if (path != given) make_parents(path);
     return real_mkdir(path, m);
 }
 int rename(const char *from, const char *to) { REAL(rename); MAP1(from); MAP1(to); return real_rename(from, to); }
