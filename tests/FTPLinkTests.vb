@@ -178,6 +178,24 @@ Public Class FTPLinkTests
     End Sub
 
     <Fact>
+    Public Sub ViewLog_OpensTheLogInItsViewer()
+        Dim viewerLog = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("VIEWER_LOG", viewerLog)
+        Try
+            Link("ViewLogButton")
+            ' The viewer runs beside the program; give it a moment to note the file.
+            For wait = 1 To 50
+                If New FileInfo(viewerLog).Length > 0 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal(Drive.Linux(Log), File.ReadAllText(viewerLog).Trim())
+        Finally
+            Environment.SetEnvironmentVariable("VIEWER_LOG", Nothing)
+            File.Delete(viewerLog)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Quit_LogsAndCloses()
         Dim run = Link("QuitButton")
 

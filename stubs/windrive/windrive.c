@@ -134,7 +134,6 @@ int lstat(const char *path, struct stat *st) { REAL(lstat); MAP1(path); return r
 int stat64(const char *path, struct stat64 *st) { REAL(stat64); MAP1(path); return real_stat64(path, st); }
 int lstat64(const char *path, struct stat64 *st) { REAL(lstat64); MAP1(path); return real_lstat64(path, st); }
 int fstatat(int fd, const char *path, struct stat *st, int fl) { REAL(fstatat); MAP1(path); return real_fstatat(fd, path, st, fl); }
-int access(const char *path, int m) { REAL(access); MAP1(path); return real_access(path, m); }
 int rmdir(const char *path) { REAL(rmdir); MAP1(path); return real_rmdir(path); }
 int unlink(const char *path) { REAL(unlink); MAP1(path); return real_unlink(path); }
 DIR *opendir(const char *path) { REAL(opendir); MAP1(path); return real_opendir(path); }
@@ -149,7 +148,31 @@ int lutimes(const char *path, const struct timeval t[2]) { REAL(lutimes); MAP1(p
 int utimensat(int fd, const char *path, const struct timespec t[2], int fl) { REAL(utimensat); MAP1(path); return real_utimensat(fd, path, t, fl); }
 int statfs(const char *path, struct statfs *s) { REAL(statfs); MAP1(path); return real_statfs(path, s); }
 int statvfs(const char *path, struct statvfs *s) { REAL(statvfs); MAP1(path); return real_statvfs(path, s); }
-int execve(const char *path, char *const a[], char *const e[]) { REAL(execve); MAP1(path); return real_execve(path, a, e); }
+/* A file of the drive has no execute bit to lack, as on Windows, and exec'ing one that is no program
+ * opens it in the program its type is associated with, as the Windows shell does: xdg-open (the
+ * viewer stand-in, stubs/viewer). Mono's shell execute reaches a document this way. */
+static int is_file(const char *path) { struct stat st; return stat(path, &st) == 0 && S_ISREG(st.st_mode); }
+int access(const char *path, int m)
+{
+    const char *given = path;
+    REAL(access);
+    MAP1(path);
+    if (path != given && (m & X_OK) && real_access(path, m) != 0 && is_file(path)) m &= ~X_OK;
+    return real_access(path, m);
+}
+int execve(const char *path, char *const a[], char *const e[])
+{
+    const char *given = path;
+    char *open_with[] = { "xdg-open", NULL, NULL };
+    REAL(execve); REAL(execvp);
+    MAP1(path);
+    real_execve(path, a, e);
+    if (errno == EACCES && path != given && is_file(path)) {
+        open_with[1] = (char *)path;
+        real_execvp(open_with[0], open_with);
+    }
+    return -1;
+}
 int execvp(const char *path, char *const a[]) { REAL(execvp); MAP1(path); return real_execvp(path, a); }
 int mkdir(const char *path, mode_t m)
 {
