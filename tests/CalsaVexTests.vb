@@ -7,7 +7,7 @@ Imports Handheld = CalsaVex.Main
 ''' default instance of Main, with an outlet's files made here (layouts in PLAN.md).
 ''' </summary>
 <Collection("UI")>
-Public Class CalsaVexTests
+Partial Public Class CalsaVexTests
     Private Const Program = "002_CalsaVex/src/bin/Debug/net48/CalsaVex.exe"
     Private Const Outlet = "\liquor\out1"
     Private main As Handheld
