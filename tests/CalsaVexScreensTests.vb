@@ -62,4 +62,70 @@ Partial Public Class CalsaVexTests
         Assert.Equal("Be 1", typed)
         Assert.Matches("Comment    Be 1[\s\S]*Comment    Be 1", File.ReadAllText(Outlet & "\hh_audit.txt"))
     End Sub
+
+    ''' <summary>Presses key in the form's box through the form's own KeyDown handler for it.</summary>
+    Private Shared Sub Press(form As Form, box As Control, key As Keys)
+        form.GetType().GetMethod(box.Name & "_KeyDown", Instance).Invoke(form, {box, New KeyEventArgs(key)})
+    End Sub
+
+    ''' <summary>Enters the typed first digit (or items, when none was typed) in ItemsUnits.</summary>
+    Private Shared Sub EnterItems(dialog As Form, Optional items As String = "1")
+        Dim entry = DirectCast(dialog, CalsaVex.ItemsUnits)
+        If entry.Items.Text = "" Then entry.Items.Text = items
+        entry.Process_Items()
+    End Sub
+
+    <Fact>
+    Public Sub Search_FromMainByCodePrefix_CountsInPlaceAndPicksARowToCount()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim shown As New List(Of String)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim search = TryCast(dialog, CalsaVex.Search)
+                               If search Is Nothing Then EnterItems(dialog) : Return
+                               shown.Add(search.Text & ": " & String.Join(", ", search.Search_List.Items.Cast(Of String)))
+                               Press(search, search.Search_List, Keys.D2)
+                               Press(search, search.Search_List, Keys.Enter)
+                           End Sub
+
+        UI.Run(Sub()
+                   main.ProductCode.Text = "la"
+                   Press(main, main.ProductCode, Keys.F1)
+               End Sub)
+
+        Assert.Equal({"Search 1-C-L: LAG01 Lager(Bottle)"}, shown)
+        ' 2 counted in the list, 1 more once picked
+        Assert.Contains("""LAG01"",3,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub Search_FromTheKeyboard_SortsAndFilters()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        UI.Run(Sub() CalsaVex.Publics.Products(2).Live = False)
+        Dim shown As New List(Of String)
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.Keyboard Then
+                                   UI.Click(Find(dialog, "DescButton"))
+                                   Return
+                               End If
+                               Dim search = DirectCast(dialog, CalsaVex.Search)
+                               Dim look = Sub() shown.Add(search.Text & ": " & String.Join(", ", search.Search_List.Items.Cast(Of String)))
+                               look()
+                               UI.Click(search.FilterLiveButton) : look()
+                               UI.Click(search.SortBinButton) : look()
+                               search.Search_List.SelectedIndex = 1
+                               UI.Click(search.FilterSectionButton) : look()
+                               UI.Click(search.SortCodeButton) : look()
+                               search.Close()
+                           End Sub
+
+        UI.Click(main.SearchButton)
+
+        Assert.Equal({"Search 1-D-L: Lager(Bottle)",
+                      "Search 2-D-A: Lager(Bottle), Red wine(Bottle)",
+                      "Search 2-B-A: B1 Lager(Bottle), B2 Red wine(Bottle)",
+                      "Search 1-B-A-S2: B2 Red wine(Bottle)",
+                      "Search 1-C-A-S2: WIN01 Red wine(Bottle)"}, shown)
+    End Sub
 End Class
