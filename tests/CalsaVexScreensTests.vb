@@ -128,4 +128,71 @@ Partial Public Class CalsaVexTests
                       "Search 1-B-A-S2: B2 Red wine(Bottle)",
                       "Search 1-C-A-S2: WIN01 Red wine(Bottle)"}, shown)
     End Sub
+
+    ''' <summary>The count order of the outlet's first bar: Cellar (location 1) counted the wine, then the lager.</summary>
+    Private Shared Sub WriteCountOrder()
+        File.WriteAllLines(Outlet & "\hh_count_order1.txt", {"""WIN01"",1,1,4,0", """LAG01"",1,2,2,500", """LAG01"",2,1,9,0"})
+    End Sub
+
+    <Fact>
+    Public Sub CountOrder_ListsTheLocationsLastCountOrder_EditsInPlaceAndPicks()
+        WriteCountOrder()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim shown As New List(Of String)
+        Dim edited = ""
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.Keyboard Then
+                                   UI.Click(Find(dialog, "CountOrderButton"))
+                               ElseIf TypeOf dialog Is CalsaVex.CountOrder Then
+                                   Dim order = DirectCast(dialog, CalsaVex.CountOrder)
+                                   Dim look = Sub() shown.Add(order.Text & ": " & String.Join(", ", order.Product_List.Items.Cast(Of String)))
+                                   look()
+                                   UI.Click(order.SortCodeButton) : look()
+                                   Press(order, order.Product_List, Keys.F2)
+                                   Press(order, order.Product_List, Keys.Enter)
+                               Else
+                                   If edited = "" Then edited = DirectCast(dialog, CalsaVex.ItemsUnits).Items.Text
+                                   EnterItems(dialog)
+                               End If
+                           End Sub
+
+        UI.Click(main.SearchButton)
+
+        Assert.Equal({"Cellar 2-CO: Red wine(Bottle), Lager(Bottle)", "Cellar 2-C: LAG01 Lager(Bottle), WIN01 Red wine(Bottle)"}, shown)
+        Assert.Equal("2.5", edited)
+        Dim counts = File.ReadAllText(Outlet & "\hh_count1.txt")
+        Assert.Contains("""LAG01"",2,500", counts)
+        Assert.Contains("""WIN01"",1,0", counts)
+    End Sub
+
+    <Fact>
+    Public Sub PreviousCount_ApplyAddsTheLastCountsOnce_ASecondApplyWarns()
+        WriteCountOrder()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim rows As String() = Nothing
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim previous = DirectCast(dialog, CalsaVex.PreviousCount)
+                               rows = previous.Count_List.Items.Cast(Of String).ToArray()
+                               UI.Click(previous.ApplyButton)
+                               ' refused, Apply leaves the list open
+                               If previous.Visible Then previous.Close()
+                           End Sub
+        Dialogs.Answers.Enqueue(DialogResult.Yes)
+        Dialogs.Answers.Enqueue(DialogResult.OK)
+        Dialogs.Answers.Enqueue(DialogResult.No)
+        UI.Run(Sub()
+                   CalsaVex.CountOrderFile.read_Count_Order_File()
+                   Call New CalsaVex.PreviousCount().ShowDialog()
+                   Call New CalsaVex.PreviousCount().ShowDialog()
+               End Sub)
+
+        Assert.Equal({"Red wine (Bottle)", "  4", "Lager (Bottle)", "  2.500"}, rows)
+        Assert.StartsWith("This will apply", Dialogs.Messages(0))
+        Assert.StartsWith("You have already applied", Dialogs.Messages(2))
+        Dim counts = File.ReadAllText(Outlet & "\hh_count1.txt")
+        Assert.Contains("""LAG01"",2,500", counts)
+        Assert.Contains("""WIN01"",4,0", counts)
+    End Sub
 End Class
