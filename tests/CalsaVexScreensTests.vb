@@ -195,4 +195,128 @@ Partial Public Class CalsaVexTests
         Assert.Contains("""LAG01"",2,500", counts)
         Assert.Contains("""WIN01"",4,0", counts)
     End Sub
+
+    <Fact>
+    Public Sub Locations_ChangeToAnother_ThenEditAnUncountedOne()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne()
+        Dim lists As New List(Of String)
+        Dim editable As New List(Of Boolean)
+        Dim names As New Queue(Of String)({"Cellar", "Back Shelf"})
+        Dialogs.Answers.Enqueue(DialogResult.Yes)
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.EditLocation Then
+                                   Dim edit = DirectCast(dialog, CalsaVex.EditLocation)
+                                   Do While names.Count > 0 AndAlso Not edit.IsDisposed
+                                       edit.L_Name.Text = names.Dequeue()
+                                       UI.Click(edit.AddButton)
+                                   Loop
+                                   Return
+                               End If
+                               Dim locations = DirectCast(dialog, CalsaVex.Locations)
+                               lists.Add(String.Join(", ", locations.LocList.Items.Cast(Of String)))
+                               If lists.Count = 1 Then
+                                   locations.LocList.SelectedIndex = 1
+                                   UI.Click(locations.ChangeButton)
+                               Else
+                                   locations.LocList.SelectedIndex = 0
+                                   editable.Add(locations.AddButton.Enabled)
+                                   locations.LocList.SelectedIndex = 1
+                                   editable.Add(locations.AddButton.Enabled)
+                                   UI.Click(locations.AddButton)
+                                   lists.Add(String.Join(", ", locations.LocList.Items.Cast(Of String)))
+                                   locations.Close()
+                               End If
+                           End Sub
+
+        UI.Click(main.LocationsButton)
+        UI.Click(main.LocationsButton)
+
+        Assert.Equal({"1   * Cellar **, 2      Shelf", "1      Cellar **, 2   * Shelf", "1      Cellar **, 2   * Back Shelf"}, lists)
+        Assert.Equal({False, True}, editable)
+        Assert.Equal({"Do you really want to change to" & vbCrLf & "Shelf ?", "Duplicate location names are not allowed in the same bar", "Location updated"}, Dialogs.Messages)
+        Assert.Equal("Back Shelf", CalsaVex.Publics.Location_Name)
+        Assert.Contains("""Back Shelf""", File.ReadAllText(Outlet & "\hh_config.txt"))
+        Assert.Contains("""CHGLOC"", 1, 2, ""Back Shelf""", File.ReadAllText(Outlet & "\hh_change.txt"))
+        Assert.Matches("Change Loc - 2 - Shelf[\s\S]*Edit location - 2 - Back Shelf", File.ReadAllText(Outlet & "\hh_audit.txt"))
+        Assert.Contains("Back Shelf", File.ReadAllText("\backup\liquor\out1\hh_config.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub Bars_ChangeBar_ReloadsItsProductsAndCountsAndNamesItsLocation()
+        Dim config = File.ReadAllLines(Outlet & "\hh_config.txt")
+        File.WriteAllLines(Outlet & "\hh_config.txt", {config(0).Replace(""",""1"",1,", """,""1"",2,"), """Lounge"",1", """Lounge Floor""", """Bar"",2", """Cellar""", """Shelf"""})
+        ' another bar's products: code, opening and transfer items and units, price, live
+        File.WriteAllLines(Outlet & "\HH_Products0.TXT", {"""listcat"",""Lounge"",2,0,0,0,0,0", """LAG01"",0,0,0,0,4,True", """WIN01"",0,0,0,0,22,False"})
+        File.WriteAllText(Outlet & "\hh_count0.txt", """LAG01"",7,0" & vbCrLf)
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne()
+        Dim rows As String() = Nothing
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim bars = DirectCast(dialog, CalsaVex.BarsForm)
+                               rows = bars.BarList.Items.Cast(Of String).ToArray()
+                               bars.BarList.SelectedIndex = 0
+                               UI.Click(bars.ChangeButton)
+                               If bars.Visible Then bars.Close()
+                           End Sub
+        Dialogs.OnMessage = Sub(text) Dialogs.Answers.Enqueue(DialogResult.Yes)
+
+        UI.Click(main.BarsButton)
+
+        Assert.Equal({"0    Lounge", "1 * Bar"}, rows)
+        Assert.Equal(0, CalsaVex.Publics.Bar_ID)
+        Assert.Equal(22, CalsaVex.Publics.Products(2).SellingPrice)
+        Assert.Equal(7, CalsaVex.Publics.Products(1).CloseItems)
+        Assert.Equal("Lounge Floor", CalsaVex.Publics.Location_Name)
+        Assert.Matches("Change Bar - 0 - Lounge - .*\r?\nChange Loc - 1 - Lounge Floor - ", File.ReadAllText(Outlet & "\hh_audit.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub UncountedAndCounted_ListTheProductsWithTheirCounts()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne("2.5")
+        Dim shown As New List(Of String)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim list = DirectCast(dialog, CalsaVex.Uncounted)
+                               shown.Add(list.Text & ": " & String.Join(", ", list.Product_List.Items.Cast(Of String)))
+                               UI.Click(list.SortDescButton)
+                               shown.Add(list.Text & ": " & String.Join(", ", list.Product_List.Items.Cast(Of String)))
+                               UI.Click(list.DetailsButton)
+                               list.Close()
+                           End Sub
+
+        UI.Click(main.UncountedButton)
+        UI.Click(main.CountedButton)
+
+        Assert.Equal({"Uncounted Products 1-C-L: WIN01 Red wine(Bottle)", "Uncounted Products 1-D-L: Red wine(Bottle)",
+                      "Counted Products 1-C-L: LAG01 Lager(Bottle) 2.50", "Counted Products 1-D-L: Lager(Bottle) 2.50"}, shown)
+        Assert.Equal({"WIN01" & vbCrLf & "Red wine", "LAG01" & vbCrLf & "Lager" & vbCrLf & "2.500"}, Dialogs.Messages)
+    End Sub
+
+    <Fact>
+    Public Sub AuditTrail_ListsTheTrail_DetailsAndAProductsCounts()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne("2")
+        CountOne("3")
+        Dim rows As String() = Nothing
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim trail = DirectCast(dialog, CalsaVex.AuditTrail)
+                               rows = trail.Audit_Trail_List.Items.Cast(Of String).ToArray()
+                               UI.Click(trail.DetailsButton)
+                               UI.Click(trail.CountButton)
+                               trail.Close()
+                           End Sub
+
+        UI.Click(main.AuditTrailButton)
+
+        Assert.Equal(File.ReadAllLines(Outlet & "\hh_audit.txt"), rows)
+        Assert.Equal("  Lager_3_Bottle_LAG01", rows.Last())
+        ' code, description, size, then the count selected, or all the counts of its product
+        Assert.Equal({"Count" & vbCrLf & "LAG01" & vbCrLf & "Lager" & vbCrLf & "Bottle" & vbCrLf & "3",
+                      "LAG01" & vbCrLf & "Lager" & vbCrLf & "Bottle" & vbCrLf & "2, 3"}, Dialogs.Messages)
+    End Sub
 End Class

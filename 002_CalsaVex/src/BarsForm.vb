@@ -107,7 +107,7 @@ Public Class BarsForm
                         write_AuditTrail_File("Change Bar - " & Bar_ID & " - " & Bar_Name & " - " & Format(Now, "d MMM H:mm"))
                         ' A bar with no locations gets "Not Used" as the name of location 1.
                         If Location_Name = "" Then change_locname("Not Used", Bar_ID, 1)
-                        write_AuditTrail_File("Change Loc - " & Location_ID & " - Not Used - " & Format(Now, "d MMM H:mm"))
+                        write_AuditTrail_File("Change Loc - " & Location_ID & " - " & Location_Name & " - " & Format(Now, "d MMM H:mm"))
                         copy_files_to_backup(outlet_id, "A"c, False)
                         Count_Since_Flag = 0
                         ' -1 marks that no product has been counted at the new bar yet.
