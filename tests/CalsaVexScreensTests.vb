@@ -319,4 +319,84 @@ Partial Public Class CalsaVexTests
         Assert.Equal({"Count" & vbCrLf & "LAG01" & vbCrLf & "Lager" & vbCrLf & "Bottle" & vbCrLf & "3",
                       "LAG01" & vbCrLf & "Lager" & vbCrLf & "Bottle" & vbCrLf & "2, 3"}, Dialogs.Messages)
     End Sub
+
+    <Fact>
+    Public Sub ChangeBarcode_AScanFillsTheFocusedBox_RefusesDuplicates_RewritesOnlyThatProduct()
+        ' a longer code that begins with the lager's
+        File.AppendAllText(Outlet & "\HH_Products1.TXT", "LAG011,""Lager keg"",""B3"",0,1,1,""Keg"",1,1,0,1,0,0,0,90,True,5099999999990,1,0,1,0,1,0,1,0,1,0,1,0,0,0,1" & vbCrLf)
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        CountOne()
+        Dim shown = ""
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim change = DirectCast(dialog, CalsaVex.ChangeBarcode)
+                               shown = String.Join(" ", change.Barcode1.Text, change.Factor1.Text, change.Barcode2.Text, change.Factor2.Text, change.Barcode3.Text)
+                               change.Barcode3.Focus()
+                               WhenUI(Function() change.Barcode3.Focused,
+                                      Sub()
+                                          main.LaserMain.Scan("5011111111110")
+                                          main.LaserMain.Scan("5012345678917")
+                                          change.Factor3.Text = "2"
+                                          change.Barcode2.Text = change.Barcode3.Text
+                                          UI.Click(change.ChangeButton)
+                                          UI.Click(change.Clear2)
+                                          UI.Click(change.ChangeButton)
+                                      End Sub)
+                           End Sub
+
+        UI.Click(main.BarcodeButton)
+
+        Assert.Equal("5012345678900 1.00 5012345678917 1.50 0", shown)
+        Assert.Equal({"This barcode is already assigned to a product", "Duplicate barcodes not allowed", "Change the barcodes?" & vbCrLf & vbCrLf & "Are you sure?", "Barcodes Changed"}, Dialogs.Messages)
+        Dim products = File.ReadAllLines(Outlet & "\HH_Products1.TXT")
+        Assert.Contains(",5012345678900,1,0,1,5011111111110,2,", products.Single(Function(l) l.StartsWith("LAG01,")))
+        Assert.Contains(",5099999999990,1,0,1,", products.Single(Function(l) l.StartsWith("LAG011,")))
+        Assert.Contains("ADDBCODE,LAG01,5012345678900,1,0,1,5011111111110,2,", File.ReadAllText(Outlet & "\hh_change.txt"))
+        Assert.Contains(",5011111111110,2,", File.ReadAllText("\backup\liquor\out1\HH_Products1.TXT"))
+    End Sub
+
+    <Fact>
+    Public Sub ChangeSellingPrice_LogsAndRewritesThePrice_ThenAComment()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim wine = CalsaVex.Publics.Products(2)
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.ItemsUnits Then EnterItems(dialog) : Return
+                               Dim price = DirectCast(dialog, CalsaVex.ChangeSellingPrice)
+                               price.NewSP.Text = "a"
+                               UI.Click(price.ChangeButton)
+                               price.NewSP.Text = "24.5"
+                               UI.Click(price.ChangeButton)
+                               UI.Click(price.AddCommentButton)
+                           End Sub
+        Enter(main.ProductCode, "WIN01")
+
+        UI.Click(main.SellPriceButton)
+
+        Assert.Equal({"The selling price must be a number", "Change the selling price from " & vbCrLf & vbCrLf & "20.00   to   24.50" & vbCrLf & vbCrLf & "Are you sure?", "Selling Price Changed"}, Dialogs.Messages)
+        Assert.Contains("CHGSP,WIN01,1,24.50", File.ReadAllText(Outlet & "\hh_change.txt"))
+        Assert.Matches("Change SP - Red wine \(Bottle\) 24.50\r?\nComment   Price Change Red wine 24.50", File.ReadAllText(Outlet & "\hh_audit.txt"))
+        Assert.Contains(",24.50,", File.ReadAllLines(Outlet & "\HH_Products1.TXT").Single(Function(l) l.StartsWith("WIN01,")))
+    End Sub
+
+    <Fact>
+    Public Sub Security_ShowsTheLicensee_ClosedByOKEnterOrEscape()
+        Dim shown As New List(Of String)
+        UI.Run(Sub() CalsaVex.Publics.customername = "The Grand Hotel")
+        For Each close In {"OK", "Enter", "Escape"}
+            Dim way = close
+            Dialogs.OnDialog = Sub(dialog)
+                                   Dim security = DirectCast(dialog, CalsaVex.Security)
+                                   shown.Add(security.Licensed.Text & " " & security.Customer.Text)
+                                   Select Case way
+                                       Case "OK" : UI.Click(security.OKButton)
+                                       Case "Enter" : Press(security, security.OKButton, Keys.Enter)
+                                       Case Else : security.GetType().GetMethod("Security_KeyDown", Instance).Invoke(security, {security, New KeyEventArgs(Keys.Escape)})
+                                   End Select
+                               End Sub
+            UI.Run(Sub() Call New CalsaVex.Security().ShowDialog())
+        Next
+
+        Assert.Equal(Enumerable.Repeat("This copy licensed to : The Grand Hotel", 3), shown)
+    End Sub
 End Class

@@ -24,8 +24,8 @@ Partial Public Class CalsaVexTests
             """Bar"",2", """Cellar""", """Shelf"""})
         File.WriteAllLines(Outlet & "\HH_Products1.TXT", {
             """listcat"",""Bar"",2,0,0,0,0,0",
-            """LAG01"",""Lager"",""B1"",0,1,1,""Bottle"",1,1,0,5,0,0,0,3.5,True,5012345678900,1,5012345678917,1.5,0,1,0,1,0,1,0,1,400,1100,0,1",
-            """WIN01"",""Red wine"",""B2"",2020,2,1,""Bottle"",1,1,0,2,0,0,0,20,True,5000000000017,6,0,1,0,1,0,1,0,1,0,1,0,0,0,1"})
+            "LAG01,""Lager"",""B1"",0,1,1,""Bottle"",1,1,0,5,0,0,0,3.5,True,5012345678900,1,5012345678917,1.5,0,1,0,1,0,1,0,1,400,1100,0,1",
+            "WIN01,""Red wine"",""B2"",2020,2,1,""Bottle"",1,1,0,2,0,0,0,20,True,5000000000017,6,0,1,0,1,0,1,0,1,0,1,0,0,0,1"})
     End Sub
 
     ''' <summary>Main as the program has it once the licence check has passed (Main_Load's next steps).</summary>

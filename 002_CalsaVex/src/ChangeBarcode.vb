@@ -13,7 +13,7 @@ Partial Public Class ChangeBarcode
 
     ''' <summary>
     ''' Shows the current product (Products(prod_index)) with its six barcodes and factors, and takes
-    ''' the scanner's reads while the form is open.
+    ''' the scanner's reads while the form is open; Closing hands them back to Main.
     ''' </summary>
     Private Sub ChangeBarcode_Load(ByVal sender As Object, ByVal e As EventArgs)
         With Products(prod_index)
@@ -34,11 +34,14 @@ Partial Public Class ChangeBarcode
             Factor5.Text = Format(.BCFactor5, "0.00")
             Factor6.Text = Format(.BCFactor6, "0.00")
         End With
+        ' The scanner's reads come here instead of to Main's counting while the form is open.
+        RemoveHandler Main.LaserMain.GoodReadEvent, AddressOf Main.LaserMain_GoodReadEvent
         AddHandler Main.LaserMain.GoodReadEvent, AddressOf LaserChangeBarcode_GoodReadEvent
     End Sub
 
     Private Sub ChangeBarcode_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         RemoveHandler Main.LaserMain.GoodReadEvent, AddressOf LaserChangeBarcode_GoodReadEvent
+        AddHandler Main.LaserMain.GoodReadEvent, AddressOf Main.LaserMain_GoodReadEvent
     End Sub
 
     ''' <summary>

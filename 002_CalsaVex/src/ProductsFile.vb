@@ -358,9 +358,8 @@ Append_Products_File_Err:
         Do While Not processfile.EndOfStream
             aline = processfile.ReadLine()
             startpos = 1
-            ' Lines are matched on their leading characters, so the code must be the first field
-            ' of a product line.
-            If Left(aline, thisProductCode.Length) = thisProductCode Then
+            ' A line is matched on its first field, the code, and the comma that ends it.
+            If Left(aline, thisProductCode.Length + 1) = thisProductCode & "," Then
                 feedelement.Code = get_parameter(aline, True, False)
                 If barnum = 1 Then
                     feedelement.Description = get_parameter(aline, True, False)
