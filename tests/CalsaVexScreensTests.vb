@@ -399,4 +399,48 @@ Partial Public Class CalsaVexTests
 
         Assert.Equal(Enumerable.Repeat("This copy licensed to : The Grand Hotel", 3), shown)
     End Sub
+
+    ''' <summary>The outlet's sections and subsections, and a cider last in beer's second subsection.</summary>
+    Private Shared Sub WriteSections()
+        File.WriteAllLines(Outlet & "\HH_Sections.TXT", {"""1 "",""Beer """, """2 "",""Wine """})
+        File.WriteAllLines(Outlet & "\HH_Subsections.TXT", {"""1 "",""General """, """2 "",""Cider """})
+        Dim products = File.ReadAllLines(Outlet & "\HH_Products1.TXT").ToList()
+        products(0) = products(0).Replace(""",2,", """,3,")
+        products.Add("CID01,""Apple cider"",""B4"",0,1,2,""Bottle"",1,1,0,0,0,0,0,4,True,0,1,0,1,0,1,0,1,0,1,0,1,0,0,0,1")
+        File.WriteAllLines(Outlet & "\HH_Products1.TXT", products)
+    End Sub
+
+    <Fact>
+    Public Sub AddProduct_SuggestsACode_RefusesAUsedOne_AddsWithItsCount()
+        WriteSections()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim suggested As New List(Of String)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim add = DirectCast(dialog, CalsaVex.AddProduct)
+                               suggested.Add(add.P_Code.Text)
+                               add.SubsectionComboBox.SelectedIndex = 1
+                               suggested.Add(add.P_Code.Text)
+                               add.P_Code.Text = "lag01"
+                               add.P_Desc.Text = "Pear cider"
+                               add.P_SizeDesc.Text = "Bottle"
+                               add.P_SellingPrice.Text = "4.5"
+                               add.Items.Text = "3"
+                               UI.Click(add.AddButton)
+                               add.P_Code.Text = "CID02"
+                               UI.Click(add.AddButton)
+                               add.Close()
+                           End Sub
+
+        UI.Click(main.AddProductButton)
+
+        ' beer's codes share no beginning; its cider subsection's do
+        Assert.Equal({"", "CID00"}, suggested)
+        Assert.Equal({"Product code LAG01 is already used", "Click ""OK"" to add a comment to the audit trail, or ""X"" to continue"}, Dialogs.Messages)
+        Assert.StartsWith("CID02,""Pear cider"",", File.ReadAllLines(Outlet & "\HH_Products1.TXT").Last())
+        Assert.Contains("ADDPRO", File.ReadAllText(Outlet & "\hh_change.txt"))
+        Assert.Matches("Add product - CID02 Pear cider\(Bottle\)\r?\n  Pear cider_3_Bottle_CID02\r?\nComment   Add Product CID02", File.ReadAllText(Outlet & "\hh_audit.txt"))
+        Assert.Contains("""CID02"",3,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
+        Assert.Contains("CID02", File.ReadAllText("\backup\liquor\out1\HH_Products1.TXT"))
+    End Sub
 End Class

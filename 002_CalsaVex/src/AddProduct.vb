@@ -890,7 +890,7 @@ Public Class AddProduct
             'Check subsection exists for this section
             'If not, reduce to default subsection
             Dim foundsection As Boolean = False
-            For n = 0 To num_products - 1
+            For n = 1 To num_products
                 If Products(n).Section = sec_num And Products(n).Subsection = sub_sec_num Then
                     foundsection = True
                     Exit For
