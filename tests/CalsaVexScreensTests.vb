@@ -443,4 +443,65 @@ Partial Public Class CalsaVexTests
         Assert.Contains("""CID02"",3,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
         Assert.Contains("CID02", File.ReadAllText("\backup\liquor\out1\HH_Products1.TXT"))
     End Sub
+
+    ''' <summary>A second outlet, Zed Bar: an ale with the lager's barcode, a wine of the same code, and a stout.</summary>
+    Private Shared Sub WriteSecondOutlet()
+        Directory.CreateDirectory("\liquor\out2")
+        File.WriteAllText("\liquor\out2\hh_config.txt", File.ReadAllText(Outlet & "\hh_config.txt").Replace("""Main Bar"",""1""", """Zed Bar"",""2"""))
+        File.WriteAllLines("\liquor\out2\HH_Products1.TXT", {
+            """listcat"",""Bar"",3,0,0,0,0,0",
+            "ALE01,""Pale ale"",""C1"",0,1,1,""Bottle"",1,1,0,0,0,0,0,3,True,5012345678900,1,0,1,0,1,0,1,0,1,0,1,0,0,0,1",
+            "WIN01,""Red wine"",""C2"",2020,2,1,""Bottle"",1,1,0,0,0,0,0,21,True,0,1,0,1,0,1,0,1,0,1,0,1,0,0,0,1",
+            "STO01,""Stout"",""C3"",0,1,1,""Can"",1,1,0,0,0,0,0,4.2,True,5000000000031,1,0,1,0,1,0,1,0,1,0,1,300,800,0,2"})
+    End Sub
+
+    <Fact>
+    Public Sub ImportProduct_FromAnotherOutlet_RefusesClashes_FillsTheFieldsAndAdds()
+        WriteSections()
+        WriteSecondOutlet()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim outlets As String() = Nothing
+        Dim products As String() = Nothing
+        Dim filled = ""
+        Dialogs.OnDialog = Sub(dialog)
+                               Select Case dialog.GetType().Name
+                                   Case "AddProduct"
+                                       Dim add = DirectCast(dialog, CalsaVex.AddProduct)
+                                       UI.Click(add.ImportButton)
+                                       filled = String.Join(" ", add.P_Code.Text, add.P_Desc.Text, add.P_SizeDesc.Text, add.SectionComboBox.Text, add.P_SellingPrice.Text)
+                                       UI.Click(add.AddButton)
+                                       add.Close()
+                                   Case "ImportProduct_OutletList"
+                                       Dim list = DirectCast(dialog, CalsaVex.ImportProduct_OutletList)
+                                       outlets = list.OutletsCB.Items.Cast(Of String).ToArray()
+                                       list.OutletsCB.SelectedIndex = 0
+                                       UI.Click(list.SearchButton)
+                                   Case "Keyboard"
+                                       UI.Click(Find(dialog, "DescButton"))
+                                   Case Else
+                                       Dim list = DirectCast(dialog, CalsaVex.ImportProduct_ProductList)
+                                       products = list.Search_List.Items.Cast(Of String).ToArray()
+                                       For Each name In {"Pale ale", "Red wine", "Stout"}
+                                           list.Search_List.SelectedIndex = Array.FindIndex(products, Function(row) row.StartsWith(name))
+                                           UI.Click(list.ImportButton)
+                                       Next
+                               End Select
+                           End Sub
+        Dialogs.Answers.Enqueue(DialogResult.OK)
+        Dialogs.Answers.Enqueue(DialogResult.No)
+
+        UI.Click(main.AddProductButton)
+
+        Assert.Equal({"2 Zed Bar"}, outlets)
+        Assert.Equal({"Pale ale(Bottle)", "Red wine(Bottle)", "Stout(Can)"}, products)
+        Assert.Equal("STO01 Stout Can 1 Beer 4.2", filled)
+        Assert.StartsWith("Product" & vbCrLf & "ALE01 Pale ale" & vbCrLf & "has barcode(s) already assigned to" & vbCrLf & "LAG01 Lager", Dialogs.Messages(0))
+        Assert.StartsWith("A product with code WIN01 already exists in this outlet.", Dialogs.Messages(1))
+        Dim changes = File.ReadAllText(Outlet & "\hh_change.txt")
+        Assert.Contains("ADDPRO", changes)
+        Assert.Contains("ADDBCODE,STO01,5000000000031,1,", changes)
+        Assert.Contains("CHGWT,STO01,300,800,0", changes)
+        Assert.StartsWith("STO01,""Stout"",", File.ReadAllLines(Outlet & "\HH_Products1.TXT").Last())
+    End Sub
 End Class
