@@ -504,4 +504,81 @@ Partial Public Class CalsaVexTests
         Assert.Contains("CHGWT,STO01,300,800,0", changes)
         Assert.StartsWith("STO01,""Stout"",", File.ReadAllLines(Outlet & "\HH_Products1.TXT").Last())
     End Sub
+
+    ''' <summary>Types factor in the TextInput box and presses Enter.</summary>
+    Private Shared Sub EnterFactor(dialog As Form, factor As String)
+        Dim input = DirectCast(dialog, CalsaVex.TextInput)
+        input.InputText.Text = factor
+        input.GetType().GetMethod("Items_KeyDown", Instance).Invoke(input, {input.InputText, New KeyEventArgs(Keys.Enter)})
+    End Sub
+
+    <Fact>
+    Public Sub UnknownBarcode_AssignedToAProductPickedInSearch_OrToTheLastProduct()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim choice = "AssignRB"
+        Dialogs.OnDialog = Sub(dialog)
+                               Select Case dialog.GetType().Name
+                                   Case "UnknownBarcodeForm"
+                                       DirectCast(Find(dialog, choice), RadioButton).Checked = True
+                                       UI.Click(Find(dialog, "NextButton"))
+                                   Case "Search"
+                                       Dim search = DirectCast(dialog, CalsaVex.Search)
+                                       search.Search_List.SelectedIndex = 1
+                                       UI.Click(search.AssignButton)
+                                   Case "TextInput"
+                                       EnterFactor(dialog, If(choice = "AssignRB", "2", ""))
+                                   Case Else
+                                       EnterItems(dialog)
+                               End Select
+                           End Sub
+
+        UI.Run(Sub() main.LaserMain.Scan("9999999999994"))
+        choice = "CurrentProductRB"
+        UI.Run(Sub() main.LaserMain.Scan("5012345678900"))
+        UI.Run(Sub() main.LaserMain.Scan("9999999999987"))
+
+        Assert.Equal({"Successfully assigned barcode", "Assigned barcode 9999999999987 to Lager Bottle"}, Dialogs.Messages)
+        Dim products = File.ReadAllLines(Outlet & "\HH_Products1.TXT")
+        Assert.Contains(",5000000000017,6,9999999999994,2,", products.Single(Function(l) l.StartsWith("WIN01,")))
+        Assert.Contains(",5012345678917,1.5,9999999999987,1,", products.Single(Function(l) l.StartsWith("LAG01,")))
+        Assert.Contains("ADDBCODE,WIN01,5000000000017,6,9999999999994,2,", File.ReadAllText(Outlet & "\hh_change.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownBarcode_FoundInOtherOutlets_CopiedToTheSameCodeOrImported()
+        WriteSecondOutlet()
+        Dim zed = File.ReadAllLines("\liquor\out2\HH_Products1.TXT")
+        zed(2) = zed(2).Replace(",True,0,1,", ",True,5000000000048,1,")
+        File.WriteAllLines("\liquor\out2\HH_Products1.TXT", zed)
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim choice = "SearchRB"
+        Dialogs.OnDialog = Sub(dialog)
+                               Select Case dialog.GetType().Name
+                                   Case "UnknownBarcodeForm"
+                                       DirectCast(Find(dialog, choice), RadioButton).Checked = True
+                                       UI.Click(Find(dialog, "NextButton"))
+                                   Case "SearchOutletForBarcode"
+                                       Dim outlets = DirectCast(Find(dialog, "OutletsCB"), ComboBox)
+                                       outlets.SelectedIndex = 0
+                                       UI.Click(Find(dialog, "SearchButton"))
+                                   Case Else
+                                       EnterItems(dialog)
+                               End Select
+                           End Sub
+        Dialogs.OnMessage = Sub(text) Dialogs.Answers.Enqueue(DialogResult.Yes)
+
+        UI.Run(Sub() main.LaserMain.Scan("5000000000048"))
+        choice = "SpecifyOutletRB"
+        UI.Run(Sub() main.LaserMain.Scan("5000000000031"))
+
+        Assert.Equal("This operation will search all outlets for a matching barcode and may take some time. Continue?", Dialogs.Messages(0))
+        Assert.StartsWith("Product Red wine (Bottle) in outlet Zed Bar has this barcode", Dialogs.Messages(1))
+        Assert.StartsWith("Assigned barcode to Red wine (Bottle) found in outlet Zed Bar(2)", Dialogs.Messages(2))
+        Assert.StartsWith("Import STO01 Stout (Can) from outlet Zed Bar(2)?", Dialogs.Messages(3))
+        Dim products = File.ReadAllLines(Outlet & "\HH_Products1.TXT")
+        Assert.Contains(",5000000000048,1,", products.Single(Function(l) l.StartsWith("WIN01,")))
+        Assert.StartsWith("STO01,""Stout"",", products.Last())
+    End Sub
 End Class

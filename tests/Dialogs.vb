@@ -34,6 +34,8 @@ Public Module Dialogs
                 f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
             ElseIf OnDialog IsNot Nothing Then
                 seen.Add(f)
+                ' a default instance shown again is a new dialog
+                AddHandler f.FormClosed, Sub() seen.Remove(f)
                 ' posted, so that this timer goes on answering the message boxes the handler opens
                 Dim handler = OnDialog
                 f.BeginInvoke(New MethodInvoker(Sub()

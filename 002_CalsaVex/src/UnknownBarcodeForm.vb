@@ -141,7 +141,7 @@ Public Class UnknownBarcodeForm
                 ofn = od.FullName
                 ' The outlet number comes from the last path segment, e.g. "\liquor\out12" gives
                 ' "12", and Val gives 12.
-                ot = ofn.Split("\")(ofn.Split("\").Length - 1).Replace("out", "").Replace("Out", "")
+                ot = od.Name.Replace("out", "").Replace("Out", "")
                 If Val(ot) = masterOutlet Then
                     If searchOutlet(ot, barcode, False) Then
                         f = True
@@ -168,7 +168,7 @@ Public Class UnknownBarcodeForm
             pb.Value = 0
             For Each od In outlet_directory.GetDirectories("out*")
                 ofn = od.FullName
-                ot = ofn.Split("\")(ofn.Split("\").Length - 1).Replace("out", "").Replace("Out", "")
+                ot = od.Name.Replace("out", "").Replace("Out", "")
 
                 ' Skips the master outlet, which was already searched above. With no master
                 ' outlet, every outlet is searched.
