@@ -581,4 +581,53 @@ Partial Public Class CalsaVexTests
         Assert.Contains(",5000000000048,1,", products.Single(Function(l) l.StartsWith("WIN01,")))
         Assert.StartsWith("STO01,""Stout"",", products.Last())
     End Sub
+
+    ''' <summary>Opens the Outlets screen from Main with handle as its dialog handler.</summary>
+    Private Sub OnOutlets(handle As Action(Of CalsaVex.OutletsForm))
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.OutletsForm Then handle(DirectCast(dialog, CalsaVex.OutletsForm)) Else dialog.Close()
+                           End Sub
+        UI.Run(Sub() GetType(Handheld).GetMethod("OutletsButton_Click", Instance).Invoke(main, {Nothing, Nothing}))
+    End Sub
+
+    Private Shared Function Folders(path As String) As String
+        Return If(Directory.Exists(path), String.Join(" ", Directory.GetDirectories(path).Select(Function(d) IO.Path.GetFileName(d)).OrderBy(Function(d) d)), "none")
+    End Function
+
+    <Fact>
+    Public Sub Outlets_BackupClearAndRemoveAnotherOutlet()
+        WriteSecondOutlet()
+        BehindTheLicenceCheck()
+        SelectOutlet(1)
+        CountOne()
+        SelectOutlet(0)
+        Dim day = Now.AddDays(-7).ToString("dd-MMM-yyyy")
+        Dim seen As New List(Of String)
+        Dialogs.OnMessage = Sub(text) Dialogs.Answers.Enqueue(DialogResult.Yes)
+
+        OnOutlets(Sub(outlets)
+                      outlets.Outlet_List.SelectedIndex = 1
+                      UI.Click(outlets.BackupButton)
+                      seen.Add(Folders("\backup\liquor\backups\out2"))
+                      outlets.Outlet_List.SelectedIndex = 1
+                      UI.Click(outlets.ClearButton)
+                      seen.Add(Folders("\backup\liquor\backups\out2"))
+                      seen.Add(String.Join(" ", Directory.GetFiles("\liquor\out2").Select(Function(f) IO.Path.GetFileName(f)).Where(Function(f) f.Contains("count") OrElse f.Contains("audit"))))
+                      outlets.Outlet_List.SelectedIndex = 1
+                      UI.Click(outlets.RemoveButton)
+                      seen.Add(String.Join(", ", outlets.Outlet_List.Items.Cast(Of String)))
+                      outlets.Outlet_List.SelectedIndex = 0
+                      UI.Click(outlets.SelectButton)
+                  End Sub)
+
+        Assert.Equal({"USER_" & day & "_a", "SYS_" & day & "_a USER_" & day & "_a", "hh_tech_audit.txt"}, seen.Take(3))
+        Assert.DoesNotContain("Zed Bar", seen(3))
+        Assert.Contains("User backup created", Dialogs.Messages)
+        Assert.Contains(Dialogs.Messages, Function(m) m.StartsWith("This will clear the count and audit trail for") AndAlso m.Contains("Zed Bar"))
+        Assert.Contains("Are you sure you want to remove ALL data, including backups, for " & vbCrLf & "Zed Bar", Dialogs.Messages)
+        Assert.False(Directory.Exists("\liquor\out2"))
+        Assert.False(Directory.Exists("\backup\liquor\out2"))
+        Assert.False(Directory.Exists("\backup\liquor\backups\out2"))
+        Assert.True(File.Exists(Outlet & "\hh_config.txt"))
+    End Sub
 End Class
