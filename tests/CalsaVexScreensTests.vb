@@ -630,4 +630,43 @@ Partial Public Class CalsaVexTests
         Assert.False(Directory.Exists("\backup\liquor\backups\out2"))
         Assert.True(File.Exists(Outlet & "\hh_config.txt"))
     End Sub
+
+    <Fact>
+    Public Sub Restore_OneOutletFromTheMirror_LeavesTheOthers()
+        ' The handheld's programs run from its root, where backup\liquor is \backup\liquor.
+        Dim folder = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Drive.Linux("C:\")
+        WriteSecondOutlet()
+        BehindTheLicenceCheck()
+        SelectOutlet(1)
+        CountOne()
+        SelectOutlet(0)
+        CountOne()
+        UI.Run(Sub() CalsaVex.FileCommon.copy_files_to_backup(1, "U"c, True))
+        File.Delete(Outlet & "\hh_count1.txt")
+        File.Delete("\liquor\out2\hh_count1.txt")
+        Dim listed As String() = Nothing
+        Dialogs.OnMessage = Sub(text) Dialogs.Answers.Enqueue(DialogResult.Yes)
+
+        OnOutlets(Sub(outlets)
+                      Dialogs.OnDialog = Sub(dialog)
+                                             Dim restore = DirectCast(dialog, CalsaVex.Restore)
+                                             listed = restore.Outlet_List.Items.Cast(Of String).ToArray()
+                                             restore.RestoreAll.Checked = False
+                                             restore.Outlet_List.SelectedIndex = 0
+                                             UI.Click(restore.RestoreButton)
+                                             restore.Close()
+                                         End Sub
+                      UI.Click(outlets.RestoreButton)
+                      outlets.Outlet_List.SelectedIndex = 0
+                      UI.Click(outlets.SelectButton)
+                  End Sub)
+        Environment.CurrentDirectory = folder
+
+        Assert.Equal(2, listed.Length)
+        Assert.Contains("Outlet restored", Dialogs.Messages)
+        Assert.True(File.Exists(Outlet & "\hh_count1.txt"))
+        Assert.False(File.Exists("\liquor\out2\hh_count1.txt"))
+        Assert.False(Directory.Exists("\liquor\backups"))
+    End Sub
 End Class

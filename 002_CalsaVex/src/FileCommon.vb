@@ -286,7 +286,8 @@ L1:
         For Each dir As String In dirArray
             restoreok = True
             If Not outid = 0 Then
-                testpos = InStr(UCase(dir), "\OUT")
+                ' Under Mono the folder's name follows a "/".
+                testpos = InStr(UCase(dir.Replace("/", "\")), "\OUT")
                 If testpos <> 0 Then
                     ' The text after \OUT is the outlet number. Example: in backup\liquor\out12 it
                     ' starts at 14, leaving 19 - 17 = 2 characters, "12".
@@ -295,11 +296,10 @@ L1:
                         restoreok = False
                     End If
                 End If
-            Else
-                If dir.IndexOf("backups") > -1 Then
-                    restoreok = False
-                End If
-
+            End If
+            ' The dated backups are never restored as an outlet.
+            If dir.IndexOf("backups") > -1 Then
+                restoreok = False
             End If
             If restoreok Then
                 fileArray = Directory.GetFiles(dir)
