@@ -669,4 +669,35 @@ Partial Public Class CalsaVexTests
         Assert.False(File.Exists("\liquor\out2\hh_count1.txt"))
         Assert.False(Directory.Exists("\liquor\backups"))
     End Sub
+
+    <Fact>
+    Public Sub Backups_RestoreADatedBackupOfAnotherOutlet_CountingGoesOnInTheCurrentOne()
+        WriteSecondOutlet()
+        BehindTheLicenceCheck()
+        SelectOutlet(1)
+        CountOne()
+        UI.Run(Sub() CalsaVex.FileCommon.copy_files_to_backup(2, "U"c, True))
+        SelectOutlet(0)
+        File.Delete("\liquor\out2\hh_count1.txt")
+        Dim rows As String() = Nothing
+        Dialogs.OnMessage = Sub(text) Dialogs.Answers.Enqueue(DialogResult.Yes)
+
+        OnOutlets(Sub(outlets)
+                      Dialogs.OnDialog = Sub(dialog)
+                                             Dim backups = DirectCast(dialog, CalsaVex.BackupsForm)
+                                             rows = backups.Backup_List.Items.Cast(Of Object).Select(Function(r) r.ToString()).ToArray()
+                                             backups.Backup_List.SelectedIndex = 1
+                                             UI.Click(backups.RestoreButton)
+                                         End Sub
+                      UI.Click(outlets.NewRestoreButton)
+                      outlets.Close()
+                  End Sub)
+        CountOne("4")
+
+        Assert.Equal({"2 Zed Bar", "   U " & Now.AddDays(-7).ToString("dd-MMM-yyyy") & " a"}, rows)
+        Assert.Contains("Backup restored", Dialogs.Messages)
+        Assert.True(File.Exists("\liquor\out2\hh_count1.txt"))
+        Assert.Contains("Lager_4_", File.ReadAllText(Outlet & "\hh_audit.txt"))
+        Assert.DoesNotContain("Lager_4_", File.ReadAllText("\liquor\out2\hh_audit.txt"))
+    End Sub
 End Class

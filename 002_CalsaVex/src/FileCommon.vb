@@ -354,7 +354,7 @@ L1:
     ''' <summary>
     ''' The outlet is taken from the backup's own config file, not from the folder name, and that
     ''' outlet's folder is replaced entirely. The outlet and audit trail globals are then pointed at
-    ''' the restored outlet.
+    ''' the restored outlet, unless another outlet is loaded.
     ''' </summary>
     Public Function restore_backup(ByVal backup_path As String) As Boolean
         Dim config_string As String
@@ -390,6 +390,12 @@ L1:
             Tech_Audit_Trail_File = "\liquor" & outlet_dir & "\hh_tech_audit.txt"
 
             Call write_TechAuditTrail_File("Backup restored from " & backup_path)
+            ' Another outlet that is loaded goes on with its own files.
+            If outlet_id <> 0 And outlet_id <> outletid Then
+                outlet_dir = "\out" & outlet_id
+                Audit_Trail_File = "\liquor" & outlet_dir & "\hh_audit.txt"
+                Tech_Audit_Trail_File = "\liquor" & outlet_dir & "\hh_tech_audit.txt"
+            End If
 
             restoredOutletID = outletid
             outletid = 0
