@@ -700,4 +700,39 @@ Partial Public Class CalsaVexTests
         Assert.Contains("Lager_4_", File.ReadAllText(Outlet & "\hh_audit.txt"))
         Assert.DoesNotContain("Lager_4_", File.ReadAllText("\liquor\out2\hh_audit.txt"))
     End Sub
+
+    <Fact>
+    Public Sub Backups_OldDaysTidiedOnSelect_RemoveOneThenClearAll()
+        Dim folder = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Drive.Linux("C:\")
+        For Each day In {"01-Jan-2026", "02-Jan-2026", "03-Jan-2026"}
+            Directory.CreateDirectory("\backup\liquor\backups\out1\USER_" & day & "_a")
+            File.Copy(Outlet & "\hh_config.txt", "\backup\liquor\backups\out1\USER_" & day & "_a\hh_config.txt")
+        Next
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim tidied = Folders("\backup\liquor\backups\out1")
+        Dim rows As New List(Of String)
+        Dialogs.OnMessage = Sub(text) Dialogs.Answers.Enqueue(DialogResult.Yes)
+
+        OnOutlets(Sub(outlets)
+                      Dialogs.OnDialog = Sub(dialog)
+                                             Dim backups = DirectCast(dialog, CalsaVex.BackupsForm)
+                                             backups.Backup_List.SelectedIndex = 1
+                                             UI.Click(backups.RemoveButton)
+                                             rows.AddRange(backups.Backup_List.Items.Cast(Of Object).Select(Function(r) r.ToString()))
+                                             UI.Click(backups.ClearButton)
+                                         End Sub
+                      UI.Click(outlets.NewRestoreButton)
+                      outlets.Close()
+                  End Sub)
+        Environment.CurrentDirectory = folder
+
+        Assert.Equal("USER_02-Jan-2026_a USER_03-Jan-2026_a", tidied)
+        ' the outlet's row and the one backup left
+        Assert.Equal("1 Main Bar", rows(0))
+        Assert.Matches("^   U 0[23]-Jan-2026 a$", rows.Single(Function(r) r.StartsWith(" ")))
+        Assert.Contains("This will clear ALL data from the backup ", Dialogs.Messages.Last())
+        Assert.False(Directory.Exists("\backup\liquor\backups"))
+    End Sub
 End Class
