@@ -735,4 +735,37 @@ Partial Public Class CalsaVexTests
         Assert.Contains("This will clear ALL data from the backup ", Dialogs.Messages.Last())
         Assert.False(Directory.Exists("\backup\liquor\backups"))
     End Sub
+
+    <Fact>
+    Public Sub SearchFromTheKeyboard_BySectionSectionDescriptionAndBinWithoutBarcodes()
+        WriteSections()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim typed As New Queue(Of String())({({"x", "SecButton"}), ({"2", "SecButton"}), ({"", "SecDescButton"}), ({"", "NoBarcodesButton", "BinButton"})})
+        Dim shown As New List(Of String)
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.Keyboard Then
+                                   Dim keys = typed.Dequeue()
+                                   Find(dialog, "KBTextBox").Text = keys(0)
+                                   For Each button In keys.Skip(1)
+                                       UI.Click(Find(dialog, button))
+                                   Next
+                                   If dialog.Visible Then dialog.Close()
+                                   Return
+                               End If
+                               Dim search = DirectCast(dialog, CalsaVex.Search)
+                               shown.Add(search.Text & ": " & String.Join(", ", search.Search_List.Items.Cast(Of String)))
+                               search.Close()
+                           End Sub
+
+        For Each search In typed.ToArray()
+            UI.Click(main.SearchButton)
+        Next
+        UI.Run(Sub() CalsaVex.Publics.filterBarcodes = False)
+
+        Assert.Equal({"Section number search must be a number"}, Dialogs.Messages)
+        Assert.Equal({"Search 1-C-L: WIN01 Red wine(Bottle)",
+                      "Search 3-SD-L: Apple cider(Bottle), Lager(Bottle), Red wine(Bottle)",
+                      "Search 1-B-L: B4 Apple cider(Bottle)"}, shown)
+    End Sub
 End Class

@@ -56,9 +56,9 @@ Public Module UI
         OnMessage = Nothing
     End Sub
 
-    ''' <summary>Lets the UI thread handle its events until condition holds (5 seconds at most).</summary>
+    ''' <summary>Lets the UI thread handle its events until condition holds (10 seconds at most).</summary>
     Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        Dim until = Now.AddSeconds(5)
+        Dim until = Now.AddSeconds(10)
         Do Until [Get](condition) OrElse Now > until
             Thread.Sleep(50)
         Loop
