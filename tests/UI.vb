@@ -6,10 +6,11 @@ Imports System.Threading
 ''' </summary>
 Public Module UI
     Private host As Form
+    Private t As Thread
 
     Private Sub Start()
         Dim ready As New ManualResetEvent(False)
-        Dim t As New Thread(Sub()
+        t = New Thread(Sub()
                                 host = New Form With {.ShowInTaskbar = False}
                                 Dim h = host.Handle
                                 StartAnswering()
@@ -20,6 +21,18 @@ Public Module UI
         t.IsBackground = True
         t.Start()
         ready.WaitOne()
+    End Sub
+
+    Public Sub [Stop]()
+        If host Is Nothing Then Return
+        host.Invoke(New MethodInvoker(Sub()
+                                          For Each f In Application.OpenForms.Cast(Of Form).ToList()
+                                              f.Dispose()
+                                          Next
+                                          Application.ExitThread()
+                                      End Sub))
+        t.Join(10000)
+        host = Nothing
     End Sub
 
     ''' <summary>Runs action on the UI thread and waits for it; its exception is rethrown here.</summary>
@@ -65,3 +78,16 @@ Public Module UI
         Return [Get](condition)
     End Function
 End Module
+
+''' <summary>
+''' After the UI tests, closes the forms left open and ends the UI thread's message loop, so that the
+''' test domain unloads without waiting on them.
+''' </summary>
+<Xunit.CollectionDefinition("UI")>
+Public Class UIShutdown
+    Implements IDisposable, Xunit.ICollectionFixture(Of UIShutdown)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        UI.Stop()
+    End Sub
+End Class
