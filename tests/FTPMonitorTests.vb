@@ -182,7 +182,7 @@ Public Class FTPMonitorTests
         UI.WaitFor(Function() Not form.Visible)
         UI.Run(Sub() GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
                    Invoke(form.NotifyIcon1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)}))
-        Assert.True(form.Visible)
+        Assert.True(UI.WaitFor(Function() form.Visible))
         Assert.False(form.Timer1.Enabled)
         Assert.False(form.NotifyIcon1.Visible)
     End Sub
