@@ -172,9 +172,11 @@ Partial Public Class CalsaVexTests
         BehindTheLicenceCheck()
         SelectOutlet(0)
         Dim rows As String() = Nothing
+        Dim selected = -1
         Dialogs.OnDialog = Sub(dialog)
                                Dim previous = DirectCast(dialog, CalsaVex.PreviousCount)
                                rows = previous.Count_List.Items.Cast(Of String).ToArray()
+                               selected = previous.Count_List.SelectedIndex
                                UI.Click(previous.ApplyButton)
                                ' refused, Apply leaves the list open
                                If previous.Visible Then previous.Close()
@@ -189,6 +191,7 @@ Partial Public Class CalsaVexTests
                End Sub)
 
         Assert.Equal({"Red wine (Bottle)", "  4", "Lager (Bottle)", "  2.500"}, rows)
+        Assert.Equal(3, selected)
         Assert.StartsWith("This will apply", Dialogs.Messages(0))
         Assert.StartsWith("You have already applied", Dialogs.Messages(2))
         Dim counts = File.ReadAllText(Outlet & "\hh_count1.txt")
@@ -767,5 +770,26 @@ Partial Public Class CalsaVexTests
         Assert.Equal({"Search 1-C-L: WIN01 Red wine(Bottle)",
                       "Search 3-SD-L: Apple cider(Bottle), Lager(Bottle), Red wine(Bottle)",
                       "Search 1-B-L: B4 Apple cider(Bottle)"}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub PreviousCount_WithNoEarlierCountsOpensEmpty()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim rows = -1
+        Dialogs.OnDialog = Sub(dialog)
+                               rows = DirectCast(dialog, CalsaVex.PreviousCount).Count_List.Items.Count
+                               dialog.Close()
+                           End Sub
+
+        ' the last audit counted nothing in this location
+        File.WriteAllLines(Outlet & "\hh_count_order1.txt", {"""LAG01"",2,1,9,0"})
+        UI.Run(Sub()
+                   CalsaVex.CountOrderFile.read_Count_Order_File()
+                   Call New CalsaVex.PreviousCount().ShowDialog()
+               End Sub)
+
+        Assert.Equal(0, rows)
+        Assert.Empty(Dialogs.Messages)
     End Sub
 End Class

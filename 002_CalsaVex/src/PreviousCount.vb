@@ -30,7 +30,7 @@ Public Class PreviousCount
             End If
         Next
         Count_List.Focus()
-        Count_List.SelectedIndex = i - 1
+        Count_List.SelectedIndex = Count_List.Items.Count - 1
 pcdone:
         Exit Sub
 pcerr:
