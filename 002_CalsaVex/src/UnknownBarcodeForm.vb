@@ -138,7 +138,6 @@ Public Class UnknownBarcodeForm
         ' it has no match.
         If masterOutlet > 0 Then
             For Each od In outlet_directory.GetDirectories("out*")
-                ofn = od.FullName
                 ' The outlet number comes from the last path segment, e.g. "\liquor\out12" gives
                 ' "12", and Val gives 12.
                 ot = od.Name.Replace("out", "").Replace("Out", "")
@@ -167,7 +166,6 @@ Public Class UnknownBarcodeForm
             pb.Visible = True
             pb.Value = 0
             For Each od In outlet_directory.GetDirectories("out*")
-                ofn = od.FullName
                 ot = od.Name.Replace("out", "").Replace("Out", "")
 
                 ' Skips the master outlet, which was already searched above. With no master
