@@ -26,12 +26,12 @@ Public Class SmlaunchTests
     End Sub
 
     <Fact>
-    Public Sub Start_DeletesIniAndKeepsTheWindowOnScreen()
+    Public Sub Start_DeletesIniAndKeepsTheWholeWindowOnScreen()
         UI.Run(Sub()
                    Form.Close()
                    File.WriteAllText("C:\Stocks8\smlaunch.ini", "old")
                    smlaunch.My.Settings.location = New Point(-4000, 9000)
-                   smlaunch.My.Settings.height = 300
+                   smlaunch.My.Settings.height = 0 ' none saved, as on the first start
                    smlaunch.My.Settings.Save()
                    Form.Show()
                End Sub)
@@ -41,6 +41,7 @@ Public Class SmlaunchTests
         Dim screen = System.Windows.Forms.Screen.PrimaryScreen.Bounds
         Assert.True(screen.Contains(New Rectangle(Form.Left, Form.Top, 1, 1)), Form.Location.ToString)
         Assert.True(Form.Bottom <= screen.Bottom)
+        Assert.True(Form.MinimiseButton.Right <= Form.ClientSize.Width, "the _ button is cut off")
     End Sub
 
     <Fact>
@@ -84,13 +85,14 @@ Public Class SmlaunchTests
 
     <Fact>
     Public Sub Minimise_SavesPositionAndHeight()
-        Dim where = Form.Location, height = Form.Height
+        Dim where As Point, height As Integer
         UI.Run(Sub()
                    smlaunch.My.Settings.location = Point.Empty
                    smlaunch.My.Settings.height = 0
+                   where = Form.Location
+                   height = Form.Height
+                   UI.Click(Form.MinimiseButton)
                End Sub)
-
-        UI.Click(Form.MinimiseButton)
 
         Assert.True(UI.WaitFor(Function() Form.WindowState = FormWindowState.Minimized))
         UI.Run(Sub() smlaunch.My.Settings.Reload())
@@ -110,9 +112,10 @@ Public Class SmlaunchTests
 
     <Fact>
     Public Sub Closing_SavesTheSettings()
-        Dim where = Form.Location
+        Dim where As Point
         UI.Run(Sub()
                    smlaunch.My.Settings.location = Point.Empty
+                   where = Form.Location
                    Form.Close()
                    smlaunch.My.Settings.Reload()
                End Sub)

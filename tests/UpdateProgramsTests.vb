@@ -36,12 +36,19 @@ Public Class UpdateProgramsTests
                                                    Threading.Thread.Sleep(100)
                                                    If File.Exists("C:\Stocks8\ftp_status.txt") AndAlso File.ReadAllText("C:\Stocks8\ftp_status.txt").Trim <> "6" Then Exit For
                                                Next
-                                               Process.Start("pkill", "-f ftp_authorise.exe").WaitForExit()
+                                               EndFtpAuthorise()
                                            End Sub)
         closer.Start()
         Dialogs.Answers.Enqueue(DialogResult.Yes)
 
-        UI.Run(Sub() Form.UpdateButton.PerformClick())
+        ' smlaunch runs from a folder other than ftp_authorise's, as when a user starts it.
+        Dim here = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Path.GetTempPath()
+        Try
+            UI.Run(Sub() Form.UpdateButton.PerformClick())
+        Finally
+            Environment.CurrentDirectory = here
+        End Try
 
         closer.Join()
         Assert.Equal("Anti-virus software may interfere", Dialogs.Messages(0).Substring(0, 33))
@@ -49,6 +56,18 @@ Public Class UpdateProgramsTests
         Assert.False(File.Exists("C:\Stocks8\sm_update\old.txt"))
         Assert.Equal("2", File.ReadAllText("C:\Stocks8\ftp_status.txt").Trim)
         Assert.Equal("backup", File.ReadAllText("C:\Stocks8\Stock_Manager.accde"))
+    End Sub
+
+    ''' <summary>Ends the ftp_authorise that smlaunch started from this process, by its id.</summary>
+    Private Shared Sub EndFtpAuthorise()
+        Dim own = CStr(Process.GetCurrentProcess().Id)
+        For Each p In Process.GetProcesses()
+            Try
+                If File.ReadAllText("/proc/" & p.Id & "/stat").Split(")"c).Last.Split(" "c)(2) = own AndAlso
+                    File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains("ftp_authorise.exe") Then p.Kill()
+            Catch ex As Exception ' it ended meanwhile
+            End Try
+        Next
     End Sub
 
     <Fact>

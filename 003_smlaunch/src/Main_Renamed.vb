@@ -56,7 +56,7 @@ Partial Friend Class Main_Renamed
         ' 0 means no height is stored. 1000 exceeds MaximumSize, so the form ends at its 372-pixel
         ' cap.
         If My.Settings.height = 0 Then My.Settings.height = 1000
-        Me.Height = My.Settings.height
+        Me.Height = Math.Min(My.Settings.height, Me.MaximumSize.Height)
 
         Me.Location = My.Settings.location
 
