@@ -30,8 +30,9 @@ Public Class AuthoriseTests
 
         Assert.Equal("5", StatusCode())
         Assert.Equal("Cannot read StockManager company name." & vbCrLf, shown.Text("StatusText"))
-        ' quiet, the window shows itself for the error
+        ' quiet, the window shows itself for the error, once
         Assert.Equal("StockManager Authorisation 11.1e", quiet.Text("Main"))
+        Assert.Equal("Cannot read StockManager company name." & vbCrLf, quiet.Text("StatusText"))
     End Sub
 
     <Fact>
@@ -52,8 +53,8 @@ Public Class AuthoriseTests
     End Sub
 
     <Fact>
-    Public Sub Exit_Closes()
-        Dim run = New ProgramRun(Program, "1234 1003 751 0 0", clicks:="QuitButton")
+    Public Sub Exit_ClosesTheWindowThatQuietModeShowedForAnError()
+        Dim run = New ProgramRun(Program, "1234 1003 751 1 0", clicks:="QuitButton")
 
         Assert.True(run.Ended)
     End Sub

@@ -62,6 +62,8 @@ Friend Class Main
 
 
     Private Sub Main_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        ' Its work runs once a start: Mono raises Shown again each time the hidden form is shown.
+        RemoveHandler Me.Shown, AddressOf Main_Shown
         On Error GoTo ERROR_HANDLER
         ' Lets the form paint before the blocking connection and transfers run on the UI thread.
         Application.DoEvents()
