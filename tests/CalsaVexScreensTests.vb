@@ -7,10 +7,11 @@ Imports Handheld = CalsaVex.Main
 Partial Public Class CalsaVexTests
     Private Const Instance = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    ''' <summary>Taps the on-screen keyboard at x, y as a finger does: MouseDown, then Click.</summary>
+    ''' <summary>Taps the on-screen keyboard at x, y as a finger does: MouseDown, then Click, on the key (a label) there.</summary>
     Private Shared Sub Tap(keyboard As Form, x As Integer, y As Integer)
-        GetType(Control).GetMethod("OnMouseDown", Instance).Invoke(keyboard, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
-        GetType(Control).GetMethod("OnClick", Instance).Invoke(keyboard, {EventArgs.Empty})
+        Dim key = keyboard.GetChildAtPoint(New Drawing.Point(x, y))
+        GetType(Control).GetMethod("OnMouseDown", Instance).Invoke(key, {New MouseEventArgs(MouseButtons.Left, 1, x - key.Left, y - key.Top, 0)})
+        GetType(Control).GetMethod("OnClick", Instance).Invoke(key, {EventArgs.Empty})
     End Sub
 
     ''' <summary>The form's control of that name, for those its designer keeps Protected.</summary>
@@ -127,6 +128,29 @@ Partial Public Class CalsaVexTests
                       "Search 2-B-A: B1 Lager(Bottle), B2 Red wine(Bottle)",
                       "Search 1-B-A-S2: B2 Red wine(Bottle)",
                       "Search 1-C-A-S2: WIN01 Red wine(Bottle)"}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub Search_TappedOnTheKeyboard_FindsTheDescriptionsHoldingIt()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dim shown = ""
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.Keyboard Then
+                                   ' W, I, then D
+                                   Tap(dialog, 40, 185)
+                                   Tap(dialog, 40, 125)
+                                   UI.Click(Find(dialog, "DescButton"))
+                                   Return
+                               End If
+                               Dim search = DirectCast(dialog, CalsaVex.Search)
+                               shown = search.Text & ": " & String.Join(", ", search.Search_List.Items.Cast(Of String))
+                               search.Close()
+                           End Sub
+
+        UI.Click(main.SearchButton)
+
+        Assert.Equal("Search 1-D-L: Red wine(Bottle)", shown)
     End Sub
 
     ''' <summary>The count order of the outlet's first bar: Cellar (location 1) counted the wine, then the lager.</summary>
@@ -447,6 +471,30 @@ Partial Public Class CalsaVexTests
         Assert.Contains("CID02", File.ReadAllText("\backup\liquor\out1\HH_Products1.TXT"))
     End Sub
 
+    <Fact>
+    Public Sub AddProduct_TakesASectionChosenWithTheKeys()
+        WriteSections()
+        BehindTheLicenceCheck()
+        SelectOutlet(0)
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim add = DirectCast(dialog, CalsaVex.AddProduct)
+                               ' Down, Down, Enter, typed in the box
+                               add.SectionComboBox.Focus()
+                               SendKeys.SendWait("{DOWN}{DOWN}{ENTER}")
+                               add.P_Code.Text = "WIN02"
+                               add.P_Desc.Text = "Rose"
+                               add.P_SizeDesc.Text = "Bottle"
+                               add.P_SellingPrice.Text = "9"
+                               add.Items.Text = "1"
+                               UI.Click(add.AddButton)
+                               add.Close()
+                           End Sub
+
+        UI.Click(main.AddProductButton)
+
+        Assert.StartsWith("WIN02,""Rose"","""",0,2,1,", File.ReadAllLines(Outlet & "\HH_Products1.TXT").Last())
+    End Sub
+
     ''' <summary>A second outlet, Zed Bar: an ale with the lager's barcode, a wine of the same code, and a stout.</summary>
     Private Shared Sub WriteSecondOutlet()
         Directory.CreateDirectory("\liquor\out2")
@@ -582,7 +630,7 @@ Partial Public Class CalsaVexTests
         Assert.StartsWith("Import STO01 Stout (Can) from outlet Zed Bar(2)?", Dialogs.Messages(3))
         Dim products = File.ReadAllLines(Outlet & "\HH_Products1.TXT")
         Assert.Contains(",5000000000048,1,", products.Single(Function(l) l.StartsWith("WIN01,")))
-        Assert.StartsWith("STO01,""Stout"",", products.Last())
+        Assert.StartsWith("STO01,""Stout"",""C3"",", products.Last())
     End Sub
 
     ''' <summary>Opens the Outlets screen from Main with handle as its dialog handler.</summary>

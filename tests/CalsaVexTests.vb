@@ -201,18 +201,29 @@ Partial Public Class CalsaVexTests
     End Sub
 
     <Fact>
-    Public Sub CountByPackBarcode_CountsPacksTimesTheFactor()
+    Public Sub CountByPackBarcode_CountsPacksTimesTheFactor_ACodeTypedNextSingly()
         BehindTheLicenceCheck()
         SelectOutlet(0)
         Dialogs.OnDialog = Sub(dialog)
-                               Dim packs = DirectCast(dialog, CalsaVex.Packs)
-                               packs.Items.Text = "2"
-                               packs.Process_Items()
+                               If TypeOf dialog Is CalsaVex.Packs Then
+                                   DirectCast(dialog, CalsaVex.Packs).Items.Text = "2"
+                                   DirectCast(dialog, CalsaVex.Packs).Process_Items()
+                               Else
+                                   DirectCast(dialog, CalsaVex.ItemsUnits).Items.Text = "1"
+                                   DirectCast(dialog, CalsaVex.ItemsUnits).Process_Items()
+                               End If
                            End Sub
 
         UI.Run(Sub() main.LaserMain.Scan("5000000000017"))
+        ' a code submits itself at its fifth character
+        UI.Run(Sub()
+                   main.ProductCode.Text = "LAG01"
+                   GetType(Handheld).GetMethod("ProductCode_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main.ProductCode, New KeyEventArgs(Keys.D1)})
+               End Sub)
 
-        Assert.Contains("""WIN01"",12,0", File.ReadAllText(Outlet & "\hh_count1.txt"))
+        Dim counts = File.ReadAllText(Outlet & "\hh_count1.txt")
+        Assert.Contains("""WIN01"",12,0", counts)
+        Assert.Contains("""LAG01"",1,0", counts)
     End Sub
 
     Private Sub Enter(box As TextBox, text As String)

@@ -44,7 +44,7 @@ Public Module Dialogs
                                                     Catch ex As Exception
                                                         Messages.Add("EXCEPTION in dialog handler: " & ex.ToString())
                                                         Console.WriteLine(Messages.Last())
-                                                        f.Close()
+                                                        f.Dispose() ' ends it even where its Closing refuses
                                                     End Try
                                                 End Sub))
             End If

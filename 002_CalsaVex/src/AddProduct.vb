@@ -756,10 +756,11 @@ Public Class AddProduct
     End Sub
 
     ''' <summary>
-    ''' Takes the number before the first space of the selected section entry.
+    ''' Takes the number before the first space of the selected section entry. The box's text is
+    ''' read: under Mono a Down key past the last entry leaves the entry shown but none selected.
     ''' </summary>
     Private Function GetSectionNumber() As Integer
-        Return CInt(Split(SectionComboBox.SelectedItem.ToString, " ")(0))
+        Return CInt(Split(SectionComboBox.Text, " ")(0))
     End Function
 
     ''' <summary>
@@ -767,7 +768,7 @@ Public Class AddProduct
     ''' </summary>
     Private Function GetSubsectionNumber() As Integer
         If SubsectionComboBox.Visible Then
-            Return CInt(Split(SubsectionComboBox.SelectedItem.ToString, " ")(0))
+            Return CInt(Split(SubsectionComboBox.Text, " ")(0))
         Else
             Dim subsection() As String = Subsections(0)
             Return CInt(subsection(0))  'Just return first subsection

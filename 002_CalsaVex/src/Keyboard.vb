@@ -115,6 +115,8 @@ Public Class Keyboard
         End If
 
         If searching = False Then 'This section sends text direct to program
+            ' Under Mono a tap between the keys gives the form's first button the focus.
+            KBTextBox.Focus()
             If ch = "&" Then      'Enter (for multiline textboxes)
                 kb_entry = KBTextBox.Text
                 Me.Close()
@@ -200,6 +202,12 @@ Public Class Keyboard
         y_row1 = 30 : y_row2 = 58 : y_row3 = 87 : y_row4 = 116 : y_row5 = 145 : y_row6 = 174 : y_row7 = 203
         x_col1 = 35 : x_col2 = 65 : x_col3 = 95 : x_col4 = 125 : x_col5 = 155 : x_col6 = 185 : x_col7 = 215
         set_letters()
+        ' A key is a Label, which takes the tap itself on the desktop framework (on the handheld's,
+        ' the tap reaches the form): it is handed on to the form's handlers.
+        For Each key In Me.Controls.OfType(Of Label)()
+            AddHandler key.MouseDown, AddressOf Key_MouseDown
+            AddHandler key.Click, AddressOf Keyboard_Click
+        Next
         KBTextBox.Focus()                                                         'This makes the cursor flash
         KBTextBox.SelectionStart = KBTextBox.Text.Length
     End Sub
@@ -292,6 +300,11 @@ Public Class Keyboard
     Private Sub Keyboard_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         ' Stores the position for Keyboard_Click, which fires after this.
         xpos = e.X : ypos = e.Y
+    End Sub
+
+    Private Sub Key_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' The tap's place on the form, for Keyboard_Click.
+        xpos = sender.Left + e.X : ypos = sender.Top + e.Y
     End Sub
 
 

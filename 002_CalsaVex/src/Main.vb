@@ -460,6 +460,8 @@ Errorhandler:
                     Application.DoEvents()
                     If Len(ProductCode.Text) = ReturnDigits Then
                         If Not Strings.Right(ProductCode.Text, 1) = "." Then
+                            ' As on Enter, a different code drops an earlier scan's pack factor.
+                            If Not ProductCode.Text = last_product_code Then Barcode.Text = "" : bcfactor = 1
                             last_product_code = ProductCode.Text
                             Process_ProdCode()
                         End If

@@ -230,7 +230,7 @@ Module Utils
                                     ' other outlet.
                                     Products(num_products).Code = get_new_code()
                                     Products(num_products).Description = row_array(1).Replace(ControlChars.Quote, "")
-                                    Products(num_products).BinNumber = row_array(2)
+                                    Products(num_products).BinNumber = row_array(2).Replace(ControlChars.Quote, "")
                                     Products(num_products).Vintage = CInt(row_array(3))
                                     Products(num_products).Section = CInt(row_array(4))
                                     Products(num_products).Subsection = CInt(row_array(5))
@@ -290,7 +290,7 @@ Module Utils
                                     ' kept. Stock counts start at zero.
                                     Products(num_products).Code = row_array(0)
                                     Products(num_products).Description = row_array(1).Replace(ControlChars.Quote, "")
-                                    Products(num_products).BinNumber = row_array(2)
+                                    Products(num_products).BinNumber = row_array(2).Replace(ControlChars.Quote, "")
                                     Products(num_products).Vintage = CInt(row_array(3))
                                     Products(num_products).Section = CInt(row_array(4))
                                     Products(num_products).Subsection = CInt(row_array(5))
