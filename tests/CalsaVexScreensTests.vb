@@ -190,6 +190,23 @@ Partial Public Class CalsaVexTests
         Assert.Contains("""WIN01"",1,0", counts)
     End Sub
 
+    ''' <summary>Opens Previous Count times over from the Count Order screen, as the user does (Search, CO, then its button).</summary>
+    Private Sub OnPreviousCount(handle As Action(Of CalsaVex.PreviousCount), Optional times As Integer = 1)
+        Dialogs.OnDialog = Sub(dialog)
+                               If TypeOf dialog Is CalsaVex.Keyboard Then
+                                   UI.Click(Find(dialog, "CountOrderButton"))
+                               ElseIf TypeOf dialog Is CalsaVex.CountOrder Then
+                                   For i = 1 To times
+                                       UI.Click(DirectCast(dialog, CalsaVex.CountOrder).PreviousCountButton)
+                                   Next
+                                   dialog.Close()
+                               Else
+                                   handle(DirectCast(dialog, CalsaVex.PreviousCount))
+                               End If
+                           End Sub
+        UI.Click(main.SearchButton)
+    End Sub
+
     <Fact>
     Public Sub PreviousCount_ApplyAddsTheLastCountsOnce_ASecondApplyWarns()
         WriteCountOrder()
@@ -197,22 +214,17 @@ Partial Public Class CalsaVexTests
         SelectOutlet(0)
         Dim rows As String() = Nothing
         Dim selected = -1
-        Dialogs.OnDialog = Sub(dialog)
-                               Dim previous = DirectCast(dialog, CalsaVex.PreviousCount)
-                               rows = previous.Count_List.Items.Cast(Of String).ToArray()
-                               selected = previous.Count_List.SelectedIndex
-                               UI.Click(previous.ApplyButton)
-                               ' refused, Apply leaves the list open
-                               If previous.Visible Then previous.Close()
-                           End Sub
         Dialogs.Answers.Enqueue(DialogResult.Yes)
         Dialogs.Answers.Enqueue(DialogResult.OK)
         Dialogs.Answers.Enqueue(DialogResult.No)
-        UI.Run(Sub()
-                   CalsaVex.CountOrderFile.read_Count_Order_File()
-                   Call New CalsaVex.PreviousCount().ShowDialog()
-                   Call New CalsaVex.PreviousCount().ShowDialog()
-               End Sub)
+
+        OnPreviousCount(Sub(previous)
+                            rows = previous.Count_List.Items.Cast(Of String).ToArray()
+                            selected = previous.Count_List.SelectedIndex
+                            UI.Click(previous.ApplyButton)
+                            ' refused, Apply leaves the list open
+                            If previous.Visible Then previous.Close()
+                        End Sub, times:=2)
 
         Assert.Equal({"Red wine (Bottle)", "  4", "Lager (Bottle)", "  2.500"}, rows)
         Assert.Equal(3, selected)
@@ -825,19 +837,16 @@ Partial Public Class CalsaVexTests
         BehindTheLicenceCheck()
         SelectOutlet(0)
         Dim rows = -1
-        Dialogs.OnDialog = Sub(dialog)
-                               rows = DirectCast(dialog, CalsaVex.PreviousCount).Count_List.Items.Count
-                               dialog.Close()
-                           End Sub
-
         ' the last audit counted nothing in this location
         File.WriteAllLines(Outlet & "\hh_count_order1.txt", {"""LAG01"",2,1,9,0"})
-        UI.Run(Sub()
-                   CalsaVex.CountOrderFile.read_Count_Order_File()
-                   Call New CalsaVex.PreviousCount().ShowDialog()
-               End Sub)
+
+        OnPreviousCount(Sub(previous)
+                            rows = previous.Count_List.Items.Count
+                            previous.Close()
+                        End Sub)
 
         Assert.Equal(0, rows)
-        Assert.Empty(Dialogs.Messages)
+        ' the Count Order screen's own word, and no error from Previous Count
+        Assert.Equal({"No counts in this location"}, Dialogs.Messages)
     End Sub
 End Class

@@ -87,6 +87,17 @@ Public Class FTPLinkTests
     End Sub
 
     <Fact>
+    Public Sub Login_WithSettingsAsFTPMonitorSavesThemWithoutKeyOrPassiveMode()
+        File.WriteAllText("C:\Stocks8\ftp_server_settings.txt", $"""Local FTP"",""127.0.0.1"",{Server.FtpPort},""ftptest"",""ftptest"",""/stocks"",1" & vbCrLf)
+
+        Dim run = Link()
+
+        Assert.Contains("Connected", run.Text("StatusText"))
+        Assert.Contains("Successful login to Local FTP", LogText())
+        Assert.True(File.Exists("C:\Stocks8\ftp_server_settings.txt"))
+    End Sub
+
+    <Fact>
     Public Sub Login_WithNoDefaultServerOrAWrongPassword_SaysSoAndLeavesTheButtonsOff()
         Settings()
         Dim noDefault = Link()

@@ -141,6 +141,30 @@ Public Class FTPMonitorTests
     End Sub
 
     <Fact>
+    Public Sub ServerDetails_KeepFTPLinksKeyAndPassiveMode_WithWhichFTPLinkLogsIn()
+        FTPLinkTests.Settings(sftpDefault:=True)
+        Server.MakeFolder("/stocks")
+        Start()
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim setup = DirectCast(dialog, FTPMonitor.FTPSetup)
+                               setup.ServerNameCB.SelectedIndex = 1
+                               GetType(ComboBox).GetMethod("OnDropDownClosed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(setup.ServerNameCB, {EventArgs.Empty})
+                               setup.FTPPort.Text = "2100"
+                               Dialogs.Answers.Enqueue(DialogResult.Yes)
+                               UI.Click(setup.CloseButton)
+                           End Sub
+
+        UI.Click(form.FTPSetupButton)
+        Dim saved = File.ReadAllLines(Settings)
+        Dim link = New ProgramRun("010_RaldeRix/src/bin/Debug/net48/FTP_Link.exe", "L 1 ""Main Bar"" ""C:\Stocks8""", seconds:=40, clicks:="")
+
+        Assert.EndsWith($",1,""{Server.Fingerprint}"",""0""", saved(0))
+        Assert.StartsWith("""Local FTP"",""127.0.0.1"",2100,", saved(1))
+        Assert.EndsWith(",0,"""",""1""", saved(1))
+        Assert.Contains("Connected", link.Text("StatusText"))
+    End Sub
+
+    <Fact>
     Public Sub Options_TheStocksPathChangesTheHomeFolderItsSettingsAndWhatQuitKeeps()
         Directory.CreateDirectory("C:\Stocks9")
         Start()

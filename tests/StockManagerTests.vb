@@ -19,9 +19,9 @@ Public Class StockManagerTests
         File.Delete("C:\Stocks8\rl_ftp_log.txt")
     End Sub
 
-    Private Function Transfer(command As String, Optional remote As String = "/rl/remote", Optional password As String = Nothing, Optional fileOrOutlet As String = "outlet1_a.zip", Optional program As String = Nothing) As ProgramRun
+    Private Function Transfer(command As String, Optional remote As String = "/rl/remote", Optional password As String = Nothing, Optional fileOrOutlet As String = "outlet1_a.zip", Optional program As String = Nothing, Optional clicks As String = Nothing) As ProgramRun
         Return New ProgramRun(If(program, Configured), String.Join(" ", command, "127.0.0.1", Server.SftpPort, Server.User, If(password, Server.Password), remote, """" & Local & """", fileOrOutlet),
-                              seconds:=15)
+                              seconds:=15, clicks:=clicks)
     End Function
 
     <Fact>
@@ -108,12 +108,9 @@ Public Class StockManagerTests
     End Sub
 
     <Fact>
-    Public Sub Exit_Closes()
-        UI.Run(Sub()
-                   Dim form As New StockManager.Main()
-                   form.Show()
-                   form.QuitButton.PerformClick()
-                   Assert.True(form.IsDisposed)
-               End Sub)
+    Public Sub Exit_ClosesTheWindowLeftOpenByAFailedTransfer()
+        Dim run = Transfer("send", clicks:="QuitButton")
+
+        Assert.True(run.Ended, run.Output)
     End Sub
 End Class

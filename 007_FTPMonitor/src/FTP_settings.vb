@@ -94,6 +94,8 @@ errorhandler:
             Else
                 m_str = m_str & CInt(0)
             End If
+            ' FTP_Link's key and passive mode, where its rows have them, are written back as it writes them.
+            If dt.Columns.Contains("F9") Then m_str = m_str & ",""" & row("F8") & """,""" & row("F9") & """"
             atextstreamwriter.WriteLine(m_str)
         Next idx
 OuttaHere:

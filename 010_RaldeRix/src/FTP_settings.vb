@@ -106,6 +106,10 @@ Module FTP_settings
         Using Adp As New OleDbDataAdapter("select * from [" & settings_file_name & "]", myConnectionString)
             Adp.Fill(dt)      ' the DataTable DT will have the field names of the flat file 
         End Using
+        ' Rows saved without the key and passive mode (FTPMonitor's seven columns) have them empty.
+        For Each column In {"F8", "F9"}
+            If Not dt.Columns.Contains(column) Then dt.Columns.Add(column)
+        Next
 
         For i As Integer = 0 To dt.Rows.Count - 1
             Dim row As DataRow = dt.Rows(i)

@@ -10,9 +10,6 @@ Partial Module Publics
     Public OutletStr2 As String
     Public Fulloutletname As String
     Public warninggiven As Short
-    ''' <summary>
-    ''' add_to_audit_trail tags entries "F" when this is True, otherwise "L".
-    ''' </summary>
     Public doing_bev As Short
     Public doing_wine As Short
     Public Thisdoitall As String

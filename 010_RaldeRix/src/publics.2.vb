@@ -46,6 +46,9 @@ Module Publics
 
     Public OutletID As Integer
     Public F_or_L_Folder As String
+    ''' <summary>
+    ''' add_to_audit_trail tags entries "F" when this is True, otherwise "L".
+    ''' </summary>
     Public doing_food As Boolean = False
     Public notsent_filename As String
     Public hh_prefix As String = "hh"
