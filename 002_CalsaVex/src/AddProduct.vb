@@ -757,7 +757,7 @@ Public Class AddProduct
 
     ''' <summary>
     ''' Takes the number before the first space of the selected section entry. The box's text is
-    ''' read: under Mono a Down key past the last entry leaves the entry shown but none selected.
+    ''' read: under Mono a key typed in the box (Enter too) leaves the entry shown but none selected.
     ''' </summary>
     Private Function GetSectionNumber() As Integer
         Return CInt(Split(SectionComboBox.Text, " ")(0))
