@@ -444,9 +444,9 @@ L1:
                         If filecount = 0 Then
                             copied = True
                         End If
-                        ' Only bar slots 1 to 30 count as count files; slot 0 and audit, change
-                        ' and money do not.
-                        If filecount > 0 And filecount <= 30 Then
+                        ' Only bar slots 1 to Z_Max_Bars count as count files; slot 0 and audit,
+                        ' change and money do not.
+                        If filecount > 0 And filecount <= Z_Max_Bars Then
                             nof_count_files = nof_count_files + 1
                         End If
 
@@ -708,7 +708,7 @@ L1:
         Dim auth_counter As Short
         Dim authfile As String
 
-        authfile = app_path & hh_prefix & "_auth"
+        authfile = home_path & hh_prefix & "_auth"
         status = RapiDeleteFile(authfile & ".txt")
         If Not status Then _
         update_status("Error deleting file " & authfile & ".txt")
