@@ -38,7 +38,7 @@ Module RAPIComms
 Err:
         MsgBox(Err.Description)
         RAPICopyCEFileToPC = False
-        Resume Next
+        Exit Function
     End Function
 
     Public Function RAPICopyPCFileToCE(ByVal PCSourceFile As String, ByVal CEDestFile As String) As Boolean
@@ -52,7 +52,7 @@ Err:
 Err:
         MsgBox(Err.Description)
         RAPICopyPCFileToCE = False
-        Resume Next
+        Exit Function
     End Function
 
     Public Sub RapiDisconnect()
@@ -174,7 +174,7 @@ Err:
         MsgBox(Err.Description)
         RapiCreateDirectory = False
 
-        Resume Next
+        Exit Function
     End Function
 
     Public Function RapiFreeSpace(ByVal PathName As String, ByRef myfree As Integer) As Integer
@@ -217,6 +217,7 @@ Err:
             If file_date.Day = Now.Day And _
                 file_date.Month = Now.Month And _
                  file_date.Year = Now.Year Then
+                RapiSynchTime = True
                 Exit Function
             Else
                 ' The device did not accept the day-first form, so the date is sent month-first
