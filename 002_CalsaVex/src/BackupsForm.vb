@@ -121,6 +121,7 @@ ErrorHandler:
         str_name = ""
 
         If Not System.IO.Directory.Exists(this_path) Then
+            list_count = 0
             Return False
         End If
 
@@ -260,7 +261,9 @@ ErrorHandler:
 
     Private Sub Outlet_List_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Backup_List.KeyDown
         If e.KeyCode = Keys.Enter Then
-            selected_outlet_id = Outlets(Backup_List.SelectedIndex + 1).Outlet_ID
+            If Backup_List.SelectedIndex >= 0 Then
+                selected_outlet_id = CType(Backup_List.SelectedItem, Backup_Data).Outlet_ID
+            End If
             Me.Close()
         End If
 
