@@ -303,77 +303,77 @@ Partial Public Class ChangeBarcode
             Barcode6.Focus()
         Else
             'check for duplicates
-            If Barcode1.Text <> "0" Then
-                If Barcode1.Text = Barcode2.Text Then
+            If Val(Barcode1.Text) <> 0 Then
+                If Val(Barcode1.Text) = Val(Barcode2.Text) Then
                     ' Focus goes to the later field of the pair before the message is shown.
                     Barcode2.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode1.Text = Barcode3.Text Then
+                ElseIf Val(Barcode1.Text) = Val(Barcode3.Text) Then
                     Barcode3.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode1.Text = Barcode4.Text Then
+                ElseIf Val(Barcode1.Text) = Val(Barcode4.Text) Then
                     Barcode4.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode1.Text = Barcode5.Text Then
+                ElseIf Val(Barcode1.Text) = Val(Barcode5.Text) Then
                     Barcode5.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode1.Text = Barcode6.Text Then
+                ElseIf Val(Barcode1.Text) = Val(Barcode6.Text) Then
                     Barcode6.Focus()
                     MsgBox(duplicate)
                     Exit Sub
                 End If
             End If
-            If Barcode2.Text <> "0" Then
-                If Barcode2.Text = Barcode3.Text Then
+            If Val(Barcode2.Text) <> 0 Then
+                If Val(Barcode2.Text) = Val(Barcode3.Text) Then
                     Barcode3.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode2.Text = Barcode4.Text Then
+                ElseIf Val(Barcode2.Text) = Val(Barcode4.Text) Then
                     Barcode4.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode2.Text = Barcode5.Text Then
+                ElseIf Val(Barcode2.Text) = Val(Barcode5.Text) Then
                     Barcode5.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode2.Text = Barcode6.Text Then
+                ElseIf Val(Barcode2.Text) = Val(Barcode6.Text) Then
                     Barcode6.Focus()
                     MsgBox(duplicate)
                     Exit Sub
                 End If
             End If
-            If Barcode3.Text <> "0" Then
-                If Barcode3.Text = Barcode4.Text Then
+            If Val(Barcode3.Text) <> 0 Then
+                If Val(Barcode3.Text) = Val(Barcode4.Text) Then
                     Barcode4.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode3.Text = Barcode5.Text Then
+                ElseIf Val(Barcode3.Text) = Val(Barcode5.Text) Then
                     Barcode5.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode3.Text = Barcode6.Text Then
+                ElseIf Val(Barcode3.Text) = Val(Barcode6.Text) Then
                     Barcode6.Focus()
                     MsgBox(duplicate)
                     Exit Sub
                 End If
             End If
-            If Barcode4.Text <> "0" Then
-                If Barcode4.Text = Barcode5.Text Then
+            If Val(Barcode4.Text) <> 0 Then
+                If Val(Barcode4.Text) = Val(Barcode5.Text) Then
                     Barcode5.Focus()
                     MsgBox(duplicate)
                     Exit Sub
-                ElseIf Barcode4.Text = Barcode6.Text Then
+                ElseIf Val(Barcode4.Text) = Val(Barcode6.Text) Then
                     Barcode6.Focus()
                     MsgBox(duplicate)
                     Exit Sub
                 End If
             End If
-            If Barcode5.Text <> "0" Then
-                If Barcode5.Text = Barcode6.Text Then
+            If Val(Barcode5.Text) <> 0 Then
+                If Val(Barcode5.Text) = Val(Barcode6.Text) Then
                     Barcode6.Focus()
                     MsgBox(duplicate)
                     Exit Sub
@@ -411,21 +411,21 @@ Partial Public Class ChangeBarcode
             '*********************************************************************************
 
             If added_deleted = False Then
-                ' The factors were just reformatted, so Val of the field matches what will be
-                ' stored. If all twelve values equal the stored ones, the form closes with no
-                ' prompt and no file writes.
+                ' The factors were just reformatted, so Val of the field, as the Single it is stored
+                ' as, matches what will be stored. If all twelve values equal the stored ones, the
+                ' form closes with no prompt and no file writes.
                 If Products(prod_index).Barcode1 = Val(Barcode1.Text) And _
                  Products(prod_index).Barcode2 = Val(Barcode2.Text) And _
                  Products(prod_index).Barcode3 = Val(Barcode3.Text) And _
                  Products(prod_index).Barcode4 = Val(Barcode4.Text) And _
                  Products(prod_index).Barcode5 = Val(Barcode5.Text) And _
                  Products(prod_index).Barcode6 = Val(Barcode6.Text) And _
-                 Products(prod_index).BCFactor1 = Val(Factor1.Text) And _
-                 Products(prod_index).BCFactor2 = Val(Factor2.Text) And _
-                 Products(prod_index).BCFactor3 = Val(Factor3.Text) And _
-                 Products(prod_index).BCFactor4 = Val(Factor4.Text) And _
-                 Products(prod_index).BCFactor5 = Val(Factor5.Text) And _
-                 Products(prod_index).BCFactor6 = Val(Factor6.Text) Then
+                 Products(prod_index).BCFactor1 = CSng(Val(Factor1.Text)) And _
+                 Products(prod_index).BCFactor2 = CSng(Val(Factor2.Text)) And _
+                 Products(prod_index).BCFactor3 = CSng(Val(Factor3.Text)) And _
+                 Products(prod_index).BCFactor4 = CSng(Val(Factor4.Text)) And _
+                 Products(prod_index).BCFactor5 = CSng(Val(Factor5.Text)) And _
+                 Products(prod_index).BCFactor6 = CSng(Val(Factor6.Text)) Then
                     'no need to change
                     Me.Close()
                     Exit Sub
