@@ -39,12 +39,12 @@ Public Class ChangeSellingPrice
         If NewSP.Text <> "" Then
             If IsNumeric(NewSP.Text) Then
                 If MsgBox("Change the selling price from " & vbCrLf & vbCrLf & FormatNumber(Products(prod_index).SellingPrice, 2) & "   to   " & _
-                          FormatNumber(Val(NewSP.Text), 2) & vbCrLf & vbCrLf & "Are you sure?", _
+                          FormatNumber(CDbl(NewSP.Text), 2) & vbCrLf & vbCrLf & "Are you sure?", _
                           MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Change Selling Price") = MsgBoxResult.Ok Then
 
                     ' The price is updated in memory first so that the changes file, audit trail
                     ' and products file below all record the new value.
-                    Products(prod_index).SellingPrice = Val(NewSP.Text)
+                    Products(prod_index).SellingPrice = CDbl(NewSP.Text)
                     write_Changes_File_SP(Products(prod_index).Code, Bar_ID, Products(prod_index).SellingPrice)
                     write_AuditTrail_File("Change SP - " & Products(prod_index).Description & " (" & Products(prod_index).SizeDesc & ") " & FormatNumber(Products(prod_index).SellingPrice, 2))
                     Write_Products_File(Bar_ID)
