@@ -416,6 +416,16 @@ Partial Public Class CalsaVexTests
         Assert.Contains("CHGSP,WIN01,1,24.50", File.ReadAllText(Outlet & "\hh_change.txt"))
         Assert.Matches("Change SP - Red wine \(Bottle\) 24.50\r?\nComment   Price Change Red wine 24.50", File.ReadAllText(Outlet & "\hh_audit.txt"))
         Assert.Contains(",24.50,", File.ReadAllLines(Outlet & "\HH_Products1.TXT").Single(Function(l) l.StartsWith("WIN01,")))
+
+        ' A price of a thousand or more keeps the record's commas its own.
+        Dialogs.OnDialog = Sub(dialog)
+                               Dim price = DirectCast(dialog, CalsaVex.ChangeSellingPrice)
+                               price.NewSP.Text = "1250"
+                               UI.Click(price.ChangeButton)
+                               UI.Click(price.CloseButton)
+                           End Sub
+        UI.Click(main.SellPriceButton)
+        Assert.Contains("CHGSP,WIN01,1,1250.00", File.ReadAllLines(Outlet & "\hh_change.txt"))
     End Sub
 
     <Fact>

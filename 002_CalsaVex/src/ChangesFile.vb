@@ -39,7 +39,7 @@ write_Changes_File_BC_error:
         ' written before the two-decimal selling price.
         sw.WriteLine("ADDPRO," & Chr(34) & prodcode & Chr(34) & "," & Chr(34) & proddesc & Chr(34) & "," & section & "," & _
                       subsection & "," & Chr(34) & sizedesc & Chr(34) & "," & Chr(34) & sizenumber & Chr(34) & "," & _
-                      FormatNumber(0, 2) & "," & FormatNumber(sellprice, 2) & "," & sizecode)
+                      FormatNumber(0, 2) & "," & FormatNumber(sellprice, 2, , , TriState.False) & "," & sizecode)
         sw.Flush()
         sw.Close()
 write_Changes_File_AP_exit:
@@ -77,8 +77,8 @@ write_Changes_File_WT_error:
         On Error GoTo write_Changes_File_SP_error
 
         Dim sw As System.IO.StreamWriter = System.IO.File.AppendText(Changes_File)
-        ' The price is written with two decimals, so 3.5 becomes 3.50.
-        sw.WriteLine("CHGSP," & prodcode & "," & barnum & "," & FormatNumber(newsp, 2))
+        ' The price is written with two decimals and no thousands separator, so 3.5 becomes 3.50.
+        sw.WriteLine("CHGSP," & prodcode & "," & barnum & "," & FormatNumber(newsp, 2, , , TriState.False))
         sw.Flush()
         sw.Close()
 write_Changes_File_SP_exit:
@@ -150,21 +150,21 @@ check_Changes_File_error:
         Dim Barcode2 As String
         Dim Barcode3 As String
         Dim Barcode4 As String
+        Dim sr As System.IO.StreamReader = Nothing
 
         On Error GoTo read_Changes_File_error
 
 
         If System.IO.File.Exists(Changes_File) Then
 
-            Dim sr As System.IO.StreamReader = System.IO.File.OpenText(Changes_File)
+            sr = System.IO.File.OpenText(Changes_File)
 
             Do While (sr.Peek() >= 0)
 
                 Dim myline As String = sr.ReadLine()
 
-                ' A line is recognised only when the tag starts at the second character, after one
-                ' leading character such as a quote.
-                If Mid(myline, 2, 8) = "ADDBCODE" Then
+                ' A line is recognised only when the tag starts at the first character.
+                If Mid(myline, 1, 8) = "ADDBCODE" Then
                     Dim first_comma As Integer
                     Dim second_comma As Integer
                     Dim prodcode As String
@@ -174,25 +174,25 @@ check_Changes_File_error:
                     If first_comma <> 0 Then
                         second_comma = InStr(first_comma + 1, myline, ",")
                         If second_comma <> 0 Then
-                            ' Each field is expected to be wrapped in one character on each side.
-                            ' For ,"ABC", with the first comma at 1 and the next at 7, Mid(line,
-                            ' 3, 3) gives ABC.
-                            prodcode = Trim(Mid(myline, first_comma + 2, second_comma - first_comma - 3))
+                            ' Each field lies between two commas. For ,ABC, with the first comma
+                            ' at 1 and the next at 5, Mid(line, 2, 3) gives ABC.
+                            prodcode = Trim(Mid(myline, first_comma + 1, second_comma - first_comma - 1))
                             first_comma = second_comma
                             second_comma = InStr(first_comma + 1, myline, ",")
                             If second_comma <> 0 Then
-                                Barcode1 = Trim(Mid(myline, first_comma + 2, second_comma - first_comma - 3))
-                                first_comma = second_comma
+                                Barcode1 = Trim(Mid(myline, first_comma + 1, second_comma - first_comma - 1))
+                                ' Each barcode is followed by its factor field, which is skipped.
+                                first_comma = InStr(second_comma + 1, myline, ",")
                                 second_comma = InStr(first_comma + 1, myline, ",")
-                                If second_comma <> 0 Then
-                                    Barcode2 = Trim(Mid(myline, first_comma + 2, second_comma - first_comma - 3))
-                                    first_comma = second_comma
+                                If first_comma <> 0 AndAlso second_comma <> 0 Then
+                                    Barcode2 = Trim(Mid(myline, first_comma + 1, second_comma - first_comma - 1))
+                                    first_comma = InStr(second_comma + 1, myline, ",")
                                     second_comma = InStr(first_comma + 1, myline, ",")
-                                    If second_comma <> 0 Then
-                                        Barcode3 = Trim(Mid(myline, first_comma + 2, second_comma - first_comma - 3))
-                                        ' The last field runs to the end of the line minus its
-                                        ' closing character.
-                                        Barcode4 = Trim(Mid(myline, second_comma + 2, Len(myline) - second_comma - 2))
+                                    If first_comma <> 0 AndAlso second_comma <> 0 Then
+                                        Barcode3 = Trim(Mid(myline, first_comma + 1, second_comma - first_comma - 1))
+                                        first_comma = InStr(second_comma + 1, myline, ",")
+                                        second_comma = InStr(first_comma + 1, myline, ",")
+                                        If first_comma <> 0 AndAlso second_comma <> 0 Then Barcode4 = Trim(Mid(myline, first_comma + 1, second_comma - first_comma - 1)) Else Barcode4 = ""
                                         prodindex = FindProduct(prodcode)
                                         ' An index of 0 means no match, so lines for unknown codes
                                         ' are skipped.
@@ -224,6 +224,7 @@ read_Changes_File_exit:
         Exit Function
 
 read_Changes_File_error:
+        If sr IsNot Nothing Then sr.Close()
         Dim msgstring As String
         msgstring = Err.Description
         MsgBox(msgstring)
