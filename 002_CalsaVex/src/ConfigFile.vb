@@ -17,9 +17,9 @@ Module ConfigFile
     Public Function Read_Config_File(ByVal barnumber As Integer) As Boolean
         'Loads the config file into products array
         'barnumber is the current count subject BEFORE any changes
+        Dim Config_Stream As System.IO.StreamReader = Nothing
         On Error GoTo ErrorTrap
         If System.IO.File.Exists(Config_File) Then
-            Dim Config_Stream As System.IO.StreamReader
             Config_Stream = System.IO.File.OpenText(Config_File)
 
             Dim str1 As String
@@ -109,6 +109,7 @@ Module ConfigFile
 Finish:
         Exit Function
 ErrorTrap:
+        If Config_Stream IsNot Nothing Then Config_Stream.Close()
         MsgBox(Err.Description)
         Resume Finish
         Resume Next
