@@ -107,6 +107,7 @@ Finish:
 ErrorTrap:
         MsgBox(Err.Description)
         Read_Count_File = False
+        close_quietly(Count_Stream)
         Resume Finish
         Resume Next
     End Function
@@ -141,6 +142,7 @@ ErrorTrap:
         Next
         Count_Stream.Close()
 
+        Write_Count_File = Write_Count
         Backup_File = home_path & outlet_dir & "\HH_Count" & barnum & "b.TXT"
 
         ' Copy does not overwrite, so the old backup is removed first.
@@ -158,6 +160,7 @@ Finish:
         Exit Function
 ErrorTrap:
         MsgBox(Err.Description)
+        close_quietly(Count_Stream)
         MsgBox("Error writing the count file. You should restore the count from the backup when you next run the program.")
         Resume Finish
         Resume Next
@@ -167,6 +170,13 @@ ErrorTrap1:
         Resume Finish
         Resume Next
     End Function
+    Private Sub close_quietly(ByVal s As System.IDisposable)
+        If s Is Nothing Then Exit Sub
+        Try
+            s.Dispose()
+        Catch
+        End Try
+    End Sub
     Public Function check_count_files(ByVal qfile As String, ByVal bfile As String) As Integer
 
         'Returns 1 if Backup does not exist and Q file does exist
