@@ -256,8 +256,9 @@ L1:
 
         Directory.CreateDirectory("\liquor")
 
-        restore_autobackup(outid)
-        restore_files_from_autobackup = -1
+        If restore_autobackup(outid) Then
+            restore_files_from_autobackup = -1
+        End If
 L0:
         Exit Function
 L1:
@@ -295,6 +296,8 @@ L1:
                     If Not outno = outid Then
                         restoreok = False
                     End If
+                Else
+                    restoreok = False
                 End If
             End If
             ' The dated backups are never restored as an outlet.
@@ -316,6 +319,7 @@ L1:
                 Call write_TechAuditTrail_File("Restored autobackup")
             End If
         Next
+        restore_autobackup = True
 L0:
         Exit Function
 L1:
@@ -369,7 +373,11 @@ L1:
             config_string = backup_path & "\hh_config.txt"
 
 
-            Call Read_Config_File_Topline(config_string, config_array, outletid, backuptime, lastchangedtime)
+            If Not Read_Config_File_Topline(config_string, config_array, outletid, backuptime, lastchangedtime) Then
+                MsgBox("Error reading configuration file")
+                restore_backup = False
+                Exit Function
+            End If
 
 
             restoreOutlet = "\liquor\out" & outletid
@@ -399,6 +407,7 @@ L1:
 
             restoredOutletID = outletid
             outletid = 0
+            restore_backup = True
 
         Else
             MsgBox("Backup folder not found")
