@@ -16,7 +16,7 @@ Public Class ImportProduct_OutletList
         If Me.OutletsCB.SelectedItem <> Nothing Then
             previous_import_outlet = Me.OutletsCB.SelectedItem
             ' Search settings are saved here because the keyboard and product list overwrite them;
-            ' they are put back once the product list closes.
+            ' they are put back before this handler returns.
             Dim lcode = code_search
             Dim ldesc = desc_search
             Dim lbin = bin_search
@@ -42,7 +42,13 @@ Public Class ImportProduct_OutletList
 
             ' An escaped keyboard shows no product list.
             If kb_escape = True Then
-
+                code_search = lcode
+                desc_search = ldesc
+                bin_search = lbin
+                sect_search = lsect
+                sect_desc_search = lsectdesc
+                count_order_search = lorder
+                search_prefix = lprefix
             Else
                 ' Cleared first so that only a pick made in this product list closes this dialog;
                 ' otherwise it stays open for another outlet.
@@ -111,10 +117,10 @@ Public Class ImportProduct_OutletList
         Next
 
         ' The outlet last searched takes priority over the master outlet.
-        If previous_import_outlet <> "" Then
+        If previous_import_outlet <> "" AndAlso Me.OutletsCB.Items.Contains(previous_import_outlet) Then
             Me.OutletsCB.SelectedItem = previous_import_outlet
         Else
-            If masterOutlet <> 0 Then
+            If masterOutlet <> 0 AndAlso Me.OutletsCB.Items.Count > 0 Then
                 Me.OutletsCB.SelectedIndex = previousmasteroutletindex
             End If
         End If
