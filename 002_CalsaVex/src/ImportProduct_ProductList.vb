@@ -60,6 +60,7 @@ Public Class ImportProduct_ProductList
                     prod_cols = data_line.Split(",")
                     'Validate that there are the required 9 columns
                     If prod_cols.Length > 8 Then
+                        If prod_cols.Length < 32 Then ReDim Preserve prod_cols(31)
                         .Code = removeQuotes(prod_cols(0))
                         .Description = removeQuotes(prod_cols(1))
                         .BinNumber = removeQuotes(prod_cols(2))
@@ -118,6 +119,7 @@ Public Class ImportProduct_ProductList
                 End While
             End If
         End With
+        If input_file IsNot Nothing Then input_file.Close()
 
         ' With an empty file prod_counter stays 0, so Inum_products is -1 and the search loops do
         ' not run.
