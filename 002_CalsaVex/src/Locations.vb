@@ -8,6 +8,7 @@ Public Class Locations
 
     Private Sub Locations_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
+        Me.KeyPreview = True
         load_locations()
 
     End Sub
