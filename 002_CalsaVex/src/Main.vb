@@ -22,7 +22,7 @@ Public Class Main
     Private Sub Main_Closing(ByVal sender As Object, _
             ByVal e As System.ComponentModel.CancelEventArgs) _
             Handles Me.Closing
-        ' The scanner is off while the exit check runs and back on afterwards.
+        ' The scanner is off while the exit check runs and back on afterwards, unless it was disposed.
         LaserMain.ScannerEnabled = False
         ' Exit checks and closing the audit files only apply when an outlet is loaded; with no
         ' outlet the form closes directly.
@@ -33,7 +33,7 @@ Public Class Main
                 AuditTrailFile.close_AuditTrail_File()
                 TechAuditTrailFile.close_TechAuditTrail_File()
                 LaserMain.Dispose()
-
+                Exit Sub
             End If
         End If
         LaserMain.ScannerEnabled = True
@@ -678,9 +678,9 @@ Errorhandler:
         Dim tempStr As String
 
         On Error GoTo Errorhandler
-        ' Example: outid 3 gives "\liquorout3\HH_Products1.txt". The function returns False when
+        ' Example: outid 3 gives "\liquor\out3\HH_Products1.txt". The function returns False when
         ' the file is missing.
-        tempStr = "\liquorout" & outid & "\HH_Products1.txt"
+        tempStr = "\liquor\out" & outid & "\HH_Products1.txt"
         If System.IO.File.Exists(tempStr) Then
             check_outlet_data = True
         Else
