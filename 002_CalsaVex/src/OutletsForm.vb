@@ -371,6 +371,8 @@ Err_Routine:
 
         If e.KeyCode.Equals(Keys.Enter) Then
 
+            previous_import_outlet = ""
+
             selected_outlet_id = Outlets(p_index(Outlet_List.SelectedIndex + 1)).Outlet_ID
 
             Tidy_Backups(selected_outlet_id)
@@ -384,6 +386,8 @@ Err_Routine:
     Private Sub SelectButton_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SelectButton.KeyDown
 
         If e.KeyCode.Equals(Keys.Enter) Then
+
+            previous_import_outlet = ""
 
             selected_outlet_id = Outlets(p_index(Outlet_List.SelectedIndex + 1)).Outlet_ID
 
@@ -404,6 +408,7 @@ Err_Routine:
         restoreForm = New Restore
 
         restoreForm.ShowDialog()
+        restoreForm.Dispose()
 
         ' refresh the list
         get_outlets("\liquor")
@@ -613,6 +618,7 @@ Err_Routine:
         restoreForm = New BackupsForm
 
         restoreForm.ShowDialog()
+        restoreForm.Dispose()
 
         ' refresh the list
         get_outlets("\liquor")
