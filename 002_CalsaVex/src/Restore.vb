@@ -219,6 +219,7 @@ PROC_ERR:
                 GoTo PROC_EXIT
             End If
         Else
+            If Outlet_List.SelectedIndex < 0 Then GoTo PROC_EXIT
             ' SelectedIndex is 0-based and p_index is 1-based, hence the + 1.
             selected_outlet_id = Outlets(p_index(Outlet_List.SelectedIndex + 1)).Outlet_ID
             If (MsgBox(vbCrLf & vbCrLf & "Restore outlet " & selected_outlet_id & vbCrLf & Outlets(p_index(Outlet_List.SelectedIndex + 1)).Outlet_Name & vbCrLf & vbCrLf & "Do you want to continue?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Restore")) = MsgBoxResult.Yes Then
