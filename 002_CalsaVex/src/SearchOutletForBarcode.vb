@@ -60,10 +60,10 @@ Public Class SearchOutletForBarcode
     Private Sub SearchButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SearchButton.Click
         'search here
 
-        SearchButton.Enabled = False
-
         'if selection made - save selection
         If OutletsCB.SelectedItem <> "" Then
+            SearchButton.Enabled = False
+
             ' Saved before searching, so the choice is remembered even when the barcode is not
             ' found.
             previous_import_outlet = OutletsCB.SelectedItem
