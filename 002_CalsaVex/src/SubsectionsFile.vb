@@ -53,7 +53,7 @@ Module SubsectionsFile
         valid_import = True
 
 Err_exit:
-        objReader.Close()
+        If objReader IsNot Nothing Then objReader.Close()
         Return valid_import
 
 err_handler:
