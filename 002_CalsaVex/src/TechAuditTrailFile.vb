@@ -27,7 +27,7 @@ Module TechAuditTrailFile
         'appand Restart line to audit trail
         objWriter = System.IO.File.AppendText(Tech_Audit_Trail_File)
         'write start line to audit trail
-        objWriter.WriteLine(Now.ToString("hh':'mm':'ss dd-MMM-yyyy") & "    " & "Restart")
+        objWriter.WriteLine(Now.ToString("HH':'mm':'ss dd-MMM-yyyy") & "    " & "Restart")
         objWriter.Flush()
         objWriter.Close()
 
@@ -51,7 +51,7 @@ err_handler:
         'write end line to audit trail
         If Not Tech_Audit_Trail_File = "" Then
             objWriter = System.IO.File.AppendText(Tech_Audit_Trail_File)
-            objWriter.WriteLine(Now.ToString("hh':'mm':'ss dd-MMM-yyyy") & "    " & "End")
+            objWriter.WriteLine(Now.ToString("HH':'mm':'ss dd-MMM-yyyy") & "    " & "End")
             objWriter.Flush()
             objWriter.Close()
         End If
@@ -76,7 +76,7 @@ err_handler:
         objWriter = System.IO.File.AppendText(Tech_Audit_Trail_File)
 
         'write line to audit trail
-        objWriter.WriteLine(Now.ToString("hh':'mm':'ss dd-MMM-yyyy") & "    " & audit_trail_entry)
+        objWriter.WriteLine(Now.ToString("HH':'mm':'ss dd-MMM-yyyy") & "    " & audit_trail_entry)
         objWriter.Flush()
         objWriter.Close()
 
