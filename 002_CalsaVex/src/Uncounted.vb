@@ -240,6 +240,10 @@ Display_Error:
     Private Sub DetailsButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DetailsButton.Click
         Dim p_index As Integer
 
+        If Product_List.SelectedIndex < 0 Then
+            Exit Sub
+        End If
+
         ' The list box is 0-based but p_index is 1-based, hence the +1.
         p_index = Me.p_index(Product_List.SelectedIndex + 1)
 
