@@ -168,6 +168,7 @@ Module Utils
         Dim line As String
         Dim data_in As String
         Dim prod_factor As Single
+        Dim import_pending As Boolean = False
 
         Dim prods_input As New StreamReader(ostring)
 
@@ -190,18 +191,18 @@ Module Utils
                             If Products(io_count).Code = prod_code Then
                                 found = True
                                 If MsgBox("Product " & row_array(1).Replace(ControlChars.Quote, "") & " (" & row_array(6).Replace(ControlChars.Quote, "") & ") in outlet " & outlet_name & " has this barcode, and it's product code matches " & Products(io_count).Description & " (" & Products(io_count).SizeDesc & ") in this outlet. Copy barcodes to this product?", MsgBoxStyle.YesNo, "Assign barcode?") = MsgBoxResult.Yes Then
-                                    Products(io_count).Barcode1 = CLng(row_array(16))
-                                    Products(io_count).BCFactor1 = CSng(row_array(17))
-                                    Products(io_count).Barcode2 = CLng(row_array(18))
-                                    Products(io_count).BCFactor2 = CSng(row_array(19))
-                                    Products(io_count).Barcode3 = CLng(row_array(20))
-                                    Products(io_count).BCFactor3 = CSng(row_array(21))
-                                    Products(io_count).Barcode4 = CLng(row_array(22))
-                                    Products(io_count).BCFactor4 = CSng(row_array(23))
-                                    Products(io_count).Barcode5 = CLng(row_array(24))
-                                    Products(io_count).BCFactor5 = CSng(row_array(25))
-                                    Products(io_count).Barcode6 = CLng(row_array(26))
-                                    Products(io_count).BCFactor6 = CSng(row_array(27))
+                                    Products(io_count).Barcode1 = CLng(Val(row_array(16)))
+                                    Products(io_count).BCFactor1 = CSng(Val(row_array(17)))
+                                    Products(io_count).Barcode2 = CLng(Val(row_array(18)))
+                                    Products(io_count).BCFactor2 = CSng(Val(row_array(19)))
+                                    Products(io_count).Barcode3 = CLng(Val(row_array(20)))
+                                    Products(io_count).BCFactor3 = CSng(Val(row_array(21)))
+                                    Products(io_count).Barcode4 = CLng(Val(row_array(22)))
+                                    Products(io_count).BCFactor4 = CSng(Val(row_array(23)))
+                                    Products(io_count).Barcode5 = CLng(Val(row_array(24)))
+                                    Products(io_count).BCFactor5 = CSng(Val(row_array(25)))
+                                    Products(io_count).Barcode6 = CLng(Val(row_array(26)))
+                                    Products(io_count).BCFactor6 = CSng(Val(row_array(27)))
                                     write_Changes_File_BC(io_count)
                                     Write_Products_File(1, Products(io_count).Code)
                                     copy_files_to_backup(outlet_id, "A", True)
@@ -224,6 +225,7 @@ Module Utils
                                 ' the limit nothing is imported.
                                 If num_products < 20000 Then
                                     num_products += 1
+                                    import_pending = True
                                     ' This product code already exists here, so a new one is
                                     ' generated. Stock counts and optic weight start at zero. Only
                                     ' the definition, barcodes and min/max weights come from the
@@ -261,6 +263,7 @@ Module Utils
                                     Products(num_products).OpticWeight = 0
                                     Products(num_products).CloseItems = 0
                                     Products(num_products).CloseUnits = 0
+                                    import_pending = False
                                     ' A barcode conflict found here is only shown. The return
                                     ' value is ignored and the import goes on.
                                     checkImportBarcodes(Products(num_products))
@@ -286,6 +289,7 @@ Module Utils
                                 ' searched.
                                 If num_products < 20000 Then
                                     num_products += 1
+                                    import_pending = True
                                     ' No product here has this code, so the other outlet's code is
                                     ' kept. Stock counts start at zero.
                                     Products(num_products).Code = row_array(0)
@@ -321,6 +325,7 @@ Module Utils
                                     Products(num_products).SizeCode = CInt(row_array(31))
                                     Products(num_products).CloseItems = 0
                                     Products(num_products).CloseUnits = 0
+                                    import_pending = False
                                     checkImportBarcodes(Products(num_products))
                                     For bar_num As Integer = 0 To num_bars
                                         Append_Products_File(bar_num, Products(num_products).Code)
@@ -351,6 +356,8 @@ Module Utils
 
         '==========================================================
 errorhandler:
+        If prods_input IsNot Nothing Then prods_input.Close()
+        If import_pending Then num_products -= 1
         If showerrors Then MsgBox(Err.Description)
         Err.Clear()
         Return False
