@@ -23,6 +23,8 @@ Public Class SmlaunchTests
         UI.Reset()
         Directory.CreateDirectory("C:\Stocks8")
         UI.Run(Sub() Form.Show())
+        ' Each test's click comes more than 3 seconds after the last, as a start leaves it.
+        smlaunch.Publics.Button_Hit_Time = DateAdd(DateInterval.Second, -5, TimeValue(Now))
     End Sub
 
     <Fact>

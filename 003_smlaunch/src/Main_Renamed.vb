@@ -166,7 +166,7 @@ Partial Friend Class Main_Renamed
 
 
             If no_problems Then
-                Process.Start("C:\Stocks8/" & programs(prognum))
+                Process.Start(My.Settings.stockspath & programs(prognum))
 
                 time_before_wait_in_secs = Now
                 enableButtons(False)
@@ -197,12 +197,12 @@ Partial Friend Class Main_Renamed
     End Sub
 
     Private Function no_double_click() As Short
-        no_double_click = -1
+        no_double_click = 0
         new_time = TimeValue(Now)
         ' Both times are time of day only. Button_Hit_Time moves only after more than 3 seconds;
-        ' for example, 10:00:00 then 10:00:04 gives 4.
+        ' for example, 10:00:00 then 10:00:04 gives 4. A negative gap means midnight has passed.
         time_diff = DateDiff(DateInterval.Second, Button_Hit_Time, new_time, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
-        If time_diff > 3 Then
+        If time_diff > 3 Or time_diff < 0 Then
             no_double_click = -1
             Button_Hit_Time = new_time
         End If
@@ -616,8 +616,8 @@ Partial Friend Class Main_Renamed
         Try
 
             'now put backup programs back into stocks folder
-            For ii = 0 To 8
-                ' Indexes 0 to 8 only. The live file is deleted first because CopyFile here does
+            For ii = 0 To 9
+                ' Indexes 0 to 9 only. The live file is deleted first because CopyFile here does
                 ' not overwrite.
                 If My.Computer.FileSystem.FileExists("C:\Stocks8\progbackup" & programs(ii)) Then
                     If My.Computer.FileSystem.FileExists("C:\Stocks8" & programs(ii)) Then
