@@ -73,6 +73,18 @@ Public Class StockManagerTests
     End Sub
 
     <Fact>
+    Public Sub Receive_WithMoreMatchesThanItHolds_WritesNoFlag()
+        For i = 1 To 52
+            Server.Put("/rl/remote/outlet1_" & i & ".txt")
+        Next
+
+        Dim run = Transfer("receive", fileOrOutlet:="1")
+
+        Assert.True(run.Ended, run.Output)
+        Assert.False(File.Exists("C:\Stocks8\rl_ftp_flag.txt"))
+    End Sub
+
+    <Fact>
     Public Sub Delete_RemovesTheRemoteFolderFlagsAndCloses()
         Server.Put("/rl/remote/sub/outlet1.zip")
 

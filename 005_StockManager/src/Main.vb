@@ -208,6 +208,7 @@ end_it:
         Exit Function
 error_handler:
         MsgBox(Err.Description)
+        failed = True
         Resume end_it
         Resume Next
     End Function
