@@ -7,7 +7,7 @@ Module AuditTrail
         audit_trail_file = Publics.audit_trail_file
         FileOpen(1, audit_trail_file, OpenMode.Append) 'last parameter is default anyway
 
-        PrintLine(1, Format(Now(), "dd-MMM-yy hh:mm"), mystring)
+        PrintLine(1, Format(Now(), "dd-MMM-yy HH:mm"), mystring)
 good_end:
         FileClose() 'apparently we can close all open files with the parameter omitted
         Exit Sub
