@@ -10,7 +10,8 @@ Friend Class FTPSetup
 
     Private Sub FTPSetup_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Dim dt As DataTable = FTP_settings.get_server_details
-        If dt Is Nothing Or dt.Rows.Count = 0 Then
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then
+            Exit Sub
         Else
             ServerNameCB.DataSource = dt
             ServerNameCB.DisplayMember = "F1"
@@ -98,6 +99,7 @@ Friend Class FTPSetup
         End If
     End Sub
     Private Sub SaveChanges()
+        If ServerNameCB.SelectedIndex = -1 Then Exit Sub
         With ServerNameCB
             ' Only the selected row receives the text-box values; picking another server reloads
             ' the boxes without writing them back.
@@ -146,15 +148,16 @@ Friend Class FTPSetup
         Dim dt As DataTable 'Initialised later
         Dim ip As String = FTPAddress.Text
         Dim mb As MsgBoxResult = MsgBox("Are you sure you want to delete " & sname & " (" & ip & ")?", MsgBoxStyle.YesNo)
-        If mb = MsgBoxResult.Yes Then
+        If mb = MsgBoxResult.Yes AndAlso ServerNameCB.SelectedIndex <> -1 Then
             dt = CType(ServerNameCB.DataSource, DataTable)
-            dt.Rows(ServerNameCB.SelectedIndex).Delete()
+            Dim delIndex As Integer = ServerNameCB.SelectedIndex
+            dt.Rows(delIndex).Delete()
             ' AcceptChanges removes the row outright, so later rows shift down one index and
             ' defaultIndex is adjusted to match, e.g. default 3 after deleting 1 becomes 2.
             dt.AcceptChanges()
-            If defaultIndex = ServerNameCB.SelectedIndex Then
+            If defaultIndex = delIndex Then
                 defaultIndex = 0
-            ElseIf defaultIndex > ServerNameCB.SelectedIndex Then
+            ElseIf defaultIndex > delIndex Then
                 defaultIndex -= 1
             End If
             FTP_settings.save_ftp_settings(dt, defaultIndex)
