@@ -13,10 +13,10 @@ Module FTP_settings
             For Each row In dt.Rows
                 ' Only rows flagged 1 are applied. If several are flagged, the last one wins. If
                 ' none is, the FTP globals keep their earlier values.
-                If row("F7") = 1 Then
+                If row("F7").ToString() = "1" Then
                     FTP_Servername = row("F1")
                     FTP_Address = row("F2")
-                    FTP_Port = row("F3")
+                    FTP_Port = row("F3").ToString()
                     FTP_Username = row("F4")
                     FTP_Password = row("F5")
                     FTP_StartFolder = row("F6")
@@ -99,7 +99,7 @@ errorhandler:
             atextstreamwriter.WriteLine(m_str)
         Next idx
 OuttaHere:
-        atextstreamwriter.Close()
+        If atextstreamwriter IsNot Nothing Then atextstreamwriter.Close()
         Exit Function
 errorhandler:
         MsgBox(Err.Description)
@@ -131,6 +131,8 @@ errorhandler:
                 listDir.Add(line)
                 line = sReader.ReadLine
             End While
+            sReader.Close()
+            response.Close()
             Return listDir.ToArray
         Catch ex As WebException
             blHasError = True
@@ -189,7 +191,6 @@ errorhandler:
         Dim SendstrException As String
         Dim fdata() As Byte
         Dim strm As Stream
-        Dim tr As StreamReader
 
         Try
             ' Get FTP reference
@@ -200,15 +201,11 @@ errorhandler:
             Request.Credentials = New NetworkCredential(FTP_Username, FTP_Password)
 
 
-            ' Open Files
-            tr = New StreamReader(local_filename)
-
             ' Read file content
-            fdata = Encoding.UTF8.GetBytes(tr.ReadToEnd())
-            tr.Close()
+            fdata = File.ReadAllBytes(local_filename)
 
 
-            ' The length is the encoded byte count, not the original file size.
+            ' The length is the file size in bytes.
             Request.ContentLength = fdata.Length
             ' Write Request
             strm = Request.GetRequestStream
@@ -218,6 +215,7 @@ errorhandler:
 
             ' Send request and close connection
             Response = CType(Request.GetResponse(), FtpWebResponse)
+            Response.Close()
 
 
             ' Return 
