@@ -12,7 +12,7 @@ Module settings
 		file_name = "C:\Stocks8\link.txt"
 		If file_exists(file_name) Then
 			FileOpen(1, "C:\Stocks8\link.txt", OpenMode.Input)
-			objText1 = LineInput(1)
+			If Not EOF(1) Then objText1 = LineInput(1)
 			objText1 = Trim(objText1)
 			FileClose()
 			' A blank first line falls back to the default folder.
