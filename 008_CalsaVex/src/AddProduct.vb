@@ -298,6 +298,7 @@ Public Class AddProduct
 
     Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
 
+        escape_hit = False
         If check_code() = False Then
             Exit Sub
         End If
@@ -355,9 +356,8 @@ Public Class AddProduct
 
         Dim audit_comment As String
         Dim Proceed As MsgBoxResult
-        ' Counts are parsed only after the product is stored, so Process_Items sees the new
-        ' product's SizeNumber through prod_index. Units are processed only when the box holds
-        ' text.
+        ' Counts are parsed again after the product is stored. Units are processed only when the
+        ' box holds text.
         Process_Items()
         If Units.Text <> "" Then
             Process_Units()
@@ -395,6 +395,11 @@ Public Class AddProduct
         UnitsLabel.Visible = False
         P_Desc.Text = ""
         P_SizeDesc.Text = ""
+        For i As Integer = 0 To 6
+            barcodes(i) = 0
+            factors(i) = 1
+        Next i
+        sizecode = 1
     End Sub
 
     Private Sub add_Product_to_Data()
@@ -626,7 +631,7 @@ Public Class AddProduct
                 new_Units = 0
                 ' For size 1 the fraction is kept as thousandths in new_Units. For example, 2.5
                 ' gives 2 items and 500 units, and -1.25 gives -1 and -250.
-                If Products(prod_index).SizeNumber = 1 Then
+                If CInt(Val(P_SizeNumber.Text)) = 1 Then
                     new_Items = CInt(Fix(f_count))
                     If f_count <> Int(f_count) Then
                         'dealing with solids of size=1
