@@ -202,7 +202,7 @@ ExitHere:
 
     Private Sub Outlet_List_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Backup_List.KeyDown
         If e.KeyCode = Keys.Enter Then
-            selected_outlet_id = Outlets(Backup_List.SelectedIndex + 1).Outlet_ID
+            If Backup_List.SelectedIndex >= 0 Then selected_outlet_id = CType(Backup_List.SelectedItem, Backup_Data).Outlet_ID
             Me.Close()
         End If
     End Sub
@@ -247,6 +247,7 @@ ExitHere:
         End If
         MsgBox("Backup restored")
         Me.Close()
+        Exit Sub
 ExitHere:
         Backups_Load(Nothing, Nothing)
         Exit Sub
