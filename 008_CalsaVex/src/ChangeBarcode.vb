@@ -87,6 +87,14 @@ Public Class ChangeBarcode
             Exit Sub
         End If
 
+        ' Each box is rewritten as the whole number it is saved as, so equal values have equal text.
+        Barcode1.Text = CLng(Val(Barcode1.Text)).ToString
+        Barcode2.Text = CLng(Val(Barcode2.Text)).ToString
+        Barcode3.Text = CLng(Val(Barcode3.Text)).ToString
+        Barcode4.Text = CLng(Val(Barcode4.Text)).ToString
+        Barcode5.Text = CLng(Val(Barcode5.Text)).ToString
+        Barcode6.Text = CLng(Val(Barcode6.Text)).ToString
+
         ' "0" marks an empty slot, set by the Clear buttons and by LostFocus on an empty box, so
         ' several unused slots never count as duplicates. The comparison is on text, so it needs
         ' the trim above.
@@ -217,7 +225,7 @@ Public Class ChangeBarcode
         If Not changed Then
             ' Stored values are compared with the entered ones. If nothing differs, the form
             ' closes without asking and without writing any file.
-            If Products(prod_index).Barcode1 <> Val(Barcode1.Text) Or Products(prod_index).Barcode2 <> Val(Barcode2.Text) Or Products(prod_index).Barcode3 <> Val(Barcode3.Text) Or Products(prod_index).Barcode4 <> Val(Barcode4.Text) Or Products(prod_index).Barcode5 <> Val(Barcode5.Text) Or Products(prod_index).Barcode6 <> Val(Barcode6.Text) Or Products(prod_index).BCFactor1 <> Val(Factor1.Text) Or Products(prod_index).BCFactor2 <> Val(Factor2.Text) Or Products(prod_index).BCFactor3 <> Val(Factor3.Text) Or Products(prod_index).BCFactor4 <> Val(Factor4.Text) Or Products(prod_index).BCFactor5 <> Val(Factor5.Text) Or Products(prod_index).BCFactor6 <> Val(Factor6.Text) Then
+            If Products(prod_index).Barcode1 <> Val(Barcode1.Text) Or Products(prod_index).Barcode2 <> Val(Barcode2.Text) Or Products(prod_index).Barcode3 <> Val(Barcode3.Text) Or Products(prod_index).Barcode4 <> Val(Barcode4.Text) Or Products(prod_index).Barcode5 <> Val(Barcode5.Text) Or Products(prod_index).Barcode6 <> Val(Barcode6.Text) Or Products(prod_index).BCFactor1 <> CSng(Val(Factor1.Text)) Or Products(prod_index).BCFactor2 <> CSng(Val(Factor2.Text)) Or Products(prod_index).BCFactor3 <> CSng(Val(Factor3.Text)) Or Products(prod_index).BCFactor4 <> CSng(Val(Factor4.Text)) Or Products(prod_index).BCFactor5 <> CSng(Val(Factor5.Text)) Or Products(prod_index).BCFactor6 <> CSng(Val(Factor6.Text)) Then
 
                 Dim msg_result As MsgBoxResult
                 msg_result = (MsgBox("Change the barcodes?" & vbCrLf & vbCrLf & "Are you sure?", MsgBoxStyle.Question + MsgBoxStyle.OkCancel, "Change Barcodes"))
