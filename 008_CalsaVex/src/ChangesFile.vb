@@ -75,7 +75,7 @@ err_write_Changes_File:
 		
         f = System.IO.File.AppendText(Changes_File)
 		' The new selling price always has two decimals, so 3.5 is written as 3.50.
-		f.WriteLine("CHGSP," & prodcode & "," & CStr(barnum) & "," & FormatNumber(newsp, 2))
+		f.WriteLine("CHGSP," & prodcode & "," & CStr(barnum) & "," & FormatNumber(newsp, 2, , , TriState.False))
 		f.Flush()
 		f.Close()
 		
@@ -158,31 +158,31 @@ err_check_Changes_File:
 		While f.Peek >= 0
             inputstring = f.ReadLine
 			
-			' This only matches when the record name starts at the second character, after one
-			' leading character such as a quote.
-			If Mid(inputstring, 2, 8) = "ADDBCODE" Then
+			' This only matches when the record name starts at the first character.
+			If Mid(inputstring, 1, 8) = "ADDBCODE" Then
 				comma_pos = InStr(1, inputstring, ",")
 				If comma_pos Then
 					quote_pos = InStr(comma_pos + 1, inputstring, ",")
 					If quote_pos Then
-						' This takes the text between two commas, less one character at each end.
-						' For X,"12345", the commas are at 2 and 10, so Mid(s, 4, 5) gives 12345.
-						prodcode = Trim(Mid(inputstring, comma_pos + 2, quote_pos - comma_pos - 3))
+						' This takes the text between two commas.
+						' For X,12345, the commas are at 2 and 8, so Mid(s, 3, 5) gives 12345.
+						prodcode = Trim(Mid(inputstring, comma_pos + 1, quote_pos - comma_pos - 1))
 						comma_pos = quote_pos
 						quote_pos = InStr(comma_pos + 1, inputstring, ",")
 						If quote_pos Then
-							value1 = Trim(Mid(inputstring, comma_pos + 2, quote_pos - comma_pos - 3))
-							comma_pos = quote_pos
+							value1 = Trim(Mid(inputstring, comma_pos + 1, quote_pos - comma_pos - 1))
+							comma_pos = InStr(quote_pos + 1, inputstring, ",")
 							quote_pos = InStr(comma_pos + 1, inputstring, ",")
 							If quote_pos Then
-								value2 = Trim(Mid(inputstring, comma_pos + 2, quote_pos - comma_pos - 3))
-								comma_pos = quote_pos
+								value2 = Trim(Mid(inputstring, comma_pos + 1, quote_pos - comma_pos - 1))
+								comma_pos = InStr(quote_pos + 1, inputstring, ",")
 								quote_pos = InStr(comma_pos + 1, inputstring, ",")
 								If quote_pos Then
-									value3 = Trim(Mid(inputstring, comma_pos + 2, quote_pos - comma_pos - 3))
-									' The last value runs to the end of the line, less its first
-									' and last characters.
-									value4 = Trim(Mid(inputstring, quote_pos + 2, Len(inputstring) - quote_pos - 2))
+									value3 = Trim(Mid(inputstring, comma_pos + 1, quote_pos - comma_pos - 1))
+									' The fourth barcode ends at the comma before its factor.
+									comma_pos = InStr(quote_pos + 1, inputstring, ",")
+									quote_pos = InStr(comma_pos + 1, inputstring, ",")
+									value4 = Trim(Mid(inputstring, comma_pos + 1, quote_pos - comma_pos - 1))
 									prodindex = FindProduct(prodcode)
 									' A zero index means the product was not found, and the line
 									' is skipped. Only barcodes 1 to 4 are restored here. Factors
@@ -211,6 +211,7 @@ Fin_read_Changes_File:
 		
 err_read_Changes_File: 
 		MsgBox(Err.Description)
+		If Not f Is Nothing Then f.Close()
 		Resume Fin_read_Changes_File
 		Resume Next
 	End Function
