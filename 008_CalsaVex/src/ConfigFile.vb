@@ -88,6 +88,7 @@ Fin_Read_Config_File:
 		Exit Function
 		
 err_Read_Config_File: 
+		If f IsNot Nothing Then f.Close()
 		MsgBox(Err.Description)
 		Resume Fin_Read_Config_File
 		Resume Next
