@@ -87,6 +87,7 @@ Fin_Read_Count_File:
 		Exit Function
 		
 err_Read_Count_File: 
+		close_quietly(f)
 		MsgBox(Err.Description)
 		Read_Count_File = False
 		Resume Fin_Read_Count_File
@@ -130,6 +131,7 @@ Fin_Write_Count_File:
 		Exit Function
 		
 err_Write_Count_File: 
+		close_quietly(f)
 		MsgBox(Err.Description)
 		MsgBox("Error writing the count file. You should restore the count from the backup when you next run the program.")
 		Resume Fin_Write_Count_File
@@ -182,5 +184,13 @@ err_check_count_files:
         Resume Next
 
     End Function
+
+    Private Sub close_quietly(ByVal s As System.IDisposable)
+        If s Is Nothing Then Exit Sub
+        Try
+            s.Dispose()
+        Catch
+        End Try
+    End Sub
 
 End Module
