@@ -70,6 +70,10 @@ Public Class EditLocation
     End Function
 
     Private Sub AddButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
+        If check_name() = False Then
+            L_Name.Focus()
+            Return
+        End If
         change_name()
     End Sub
 
