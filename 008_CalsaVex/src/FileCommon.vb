@@ -202,9 +202,9 @@ errhead:
         ' 1. clear any existing data for the given outlet
         ' 2. restore data from backup folder 
         ' Don't restore config data here - this should only be done by user prompt
-        restore_autobackup(outid)
-
-        restore_files_from_autobackup = -1
+        If restore_autobackup(outid) Then
+            restore_files_from_autobackup = -1
+        End If
 
 errtail:    Exit Function
 errhead:     MsgBox(Err.Description) : Resume errtail : Resume Next
@@ -245,6 +245,8 @@ errhead:     MsgBox(Err.Description) : Resume errtail : Resume Next
                     If testid <> outid Then
                         donothing = False
                     End If
+                Else
+                    donothing = False
                 End If
             Else
                 ' don't try to restore backups within a backup
@@ -275,6 +277,8 @@ errhead:     MsgBox(Err.Description) : Resume errtail : Resume Next
             End If
 
         Next
+
+        restore_autobackup = True
 
 errtail:
         Exit Function
@@ -393,7 +397,10 @@ errhead:     MsgBox(Err.Description) : Resume errtail : Resume Next
             Dim temp_ddt As Date
             Dim temp_end As Date
 
-            Read_Config_File_Topline(backup_path & "\hf_config.txt", backup_folders, OutletID, temp_ddt, temp_end)
+            If Not Read_Config_File_Topline(backup_path & "\hf_config.txt", backup_folders, OutletID, temp_ddt, temp_end) Then
+                MsgBox("Error reading configuration file in " & backup_path)
+                Return False
+            End If
 
             OutletFolder = "\food\out" & OutletID
             If IO.Directory.Exists(OutletFolder) Then
@@ -414,6 +421,7 @@ errhead:     MsgBox(Err.Description) : Resume errtail : Resume Next
             restoredOutletID = OutletID
 
             OutletID = 0
+            Return True
         Else
             MsgBox("Backup folder not found")
             Return False
