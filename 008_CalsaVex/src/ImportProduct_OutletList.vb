@@ -38,7 +38,14 @@ Public Class ImportProduct_OutletList
 
         System.Windows.Forms.Application.DoEvents()
         ' Escape on the keyboard ends here, before the product list opens.
-        If kb_escape = True Then Exit Sub
+        If kb_escape = True Then
+            code_search = code_search_old
+            desc_search = desc_search_old
+            sect_search = sect_search_old
+            sect_desc_search = sect_desc_search_old
+            search_prefix = search_prefix_old
+            Exit Sub
+        End If
 
         import_prod_selected = False
 
@@ -97,7 +104,7 @@ Public Class ImportProduct_OutletList
         Next
 
         ' The remembered item text takes precedence over the master outlet default.
-        If previous_import_outlet <> "" Then
+        If previous_import_outlet <> "" AndAlso OutletsCB.Items.Contains(previous_import_outlet) Then
             OutletsCB.SelectedItem = previous_import_outlet
         ElseIf masterOutlet <> 0 Then
             OutletsCB.SelectedIndex = selected_index
