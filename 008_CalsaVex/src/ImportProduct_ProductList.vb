@@ -59,6 +59,7 @@ Public Class ImportProduct_ProductList
                 ' Lines with 8 or fewer comma-separated fields are skipped and do not use up an
                 ' index.
                 If words.Length > 8 Then
+                    If words.Length < 22 Then ReDim Preserve words(21)
                     With IProducts(k)
                         .Code = removeQuotes(words(0))
                         .Description = removeQuotes(words(1))
@@ -94,6 +95,7 @@ Public Class ImportProduct_ProductList
             Loop
 
         End If
+        efile.Close()
         ' k points one past the last stored product. For example, 3 accepted lines leave k = 4,
         ' giving 3 products.
         Inum_products = k - 1
@@ -132,6 +134,7 @@ Public Class ImportProduct_ProductList
 ' Any error, including a missing file, shows the message and leaves the form open with an empty
 ' list.
 Err_Handler:
+        If efile IsNot Nothing Then efile.Close()
         MsgBox(Err.Description)
         Err.Clear()
         Exit Sub
