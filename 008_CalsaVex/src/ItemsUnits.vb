@@ -47,7 +47,7 @@ Public Class ItemsUnits
                     ' For multi-unit products a "." means zero whole items, so focus moves
                     ' straight to Units.
                     Items.Text = "0"
-                    Units.Focus()
+                    Me.ActiveControl = Units
                 End If
             End If
             count_first_digit = ""
@@ -167,7 +167,7 @@ Public Class ItemsUnits
                     If new_items_multiplier <> 1 Then
                         ' This puts the stripped multiplier back into the box, so pressing Enter
                         ' in Items again parses it a second time.
-                        Items.Text = CStr(new_Items) & "x" & CStr(new_items_multiplier)
+                        Items.Text = Items.Text & "x" & CStr(new_items_multiplier)
                     End If
                     If Value - Int(Value) = 0 Then
 
