@@ -40,6 +40,7 @@ Public Class Main
                 close_AuditTrail_File()
                 close_TechAuditTrail_File()
                 Me.LaserMain.Dispose()
+                Exit Sub
             End If
         End If
         Me.LaserMain.ScannerEnabled = True
