@@ -260,7 +260,6 @@ panic:
         End If
         selected_outlet_id = 0  ' dont remove_Outlet_Folder
         Outlet_List.SelectedIndex = -1
-        outlet_id = 0
         Exit Sub
 panic:
         MsgBox(Err.Description)
@@ -337,6 +336,7 @@ panic:
         ' The backups dialog may add or remove outlets, so the list is rebuilt after it closes.
         Dim form As BackupsForm = New BackupsForm()
         form.ShowDialog()
+        form.Dispose()
         get_outlets("\food")
         create_index()
         load_outlets()
