@@ -17,14 +17,14 @@ Public Class Packs
     Public Sub Process_Items()
         If IsNumeric(Items.Text) Or Items.Text = "" Then
             ' Fractions of a pack are rejected; empty text passes here and counts as zero packs.
-            If Val(Items.Text) <> Fix(Val(Items.Text)) Then
+            If Items.Text <> "" AndAlso CDbl(Items.Text) <> Fix(CDbl(Items.Text)) Then
                 Beep()
                 MsgBox("You must enter a whole number" & vbLf & _
                        "or hit On/Esc to cancel.", _
                        MsgBoxStyle.Exclamation, "CalsaVex Food")
                 Items.Text = ""
             Else
-                Dim x! : If Items.Text = "" Then x = 0.0 Else x = Val(Items.Text)
+                Dim x! : If Items.Text = "" Then x = 0.0 Else x = CDbl(Items.Text)
                 ' Fix truncates the item total. If x * bcfactor is 12.5, then new_Items is 12.
                 new_Items = Fix(x * bcfactor)
                 ' A SizeNumber of 1 turns the leftover into thousandths, so the 0.5 above becomes
