@@ -43,7 +43,7 @@ Public Const productsfilestem = "\hf_products"
                     i = 0
                     ' costread stays True inside this loop, so the loop ends only at end of file
                     ' or when the record count is reached.
-                    While fs.Peek >= 0 And costread And i <= recs
+                    While fs.Peek >= 0 And costread And i < recs
                         strin = fs.ReadLine
                         ' i is raised before it is used, so the first product goes in Products(1)
                         ' and Products(0) is never filled here.
@@ -83,6 +83,7 @@ Public Const productsfilestem = "\hf_products"
                 Else
                     MsgBox("The number of products in the file (" & recs & ") exceeds the maximum of " & 20000, MsgBoxStyle.OkOnly, "CalsaVex Food")
                     costread = False
+                    fs.Close()
                 End If
                 If costread Then
                     fs.Close()
@@ -99,6 +100,7 @@ err_read_products:
         ' Shows the description of the product being parsed when the error occurred, to help find
         ' the bad line.
         MsgBox(Err.Description & Chr(13) & Products(i).Description)
+        If Not fs Is Nothing Then fs.Close()
         Resume exit_read_products
         Resume Next
     End Function
@@ -113,11 +115,7 @@ err_read_products:
         Dim write_onfixed As Short
         Dim t As StreamWriter
         Products_File = "\food" & outlet_dir & "\hf_products1.txt"
-        If System.IO.File.Exists(Products_File) Then
-            ' Deleting first means CreateText never appends to the old contents.
-            System.IO.File.Delete(Products_File)
-        End If
-        t = System.IO.File.CreateText(Products_File)
+        t = System.IO.File.CreateText(Products_File & ".tmp")
         With t
             .WriteLine(Chr(34) & outlet_name & Chr(34) & "," & Chr(34) & Bars(barnum).Bar_Name & Chr(34) & "," & num_products & ",0,0,0,0,0")
             For i = 1 To num_products
@@ -131,11 +129,18 @@ err_read_products:
             Next
         End With
         t.Close()
+        If System.IO.File.Exists(Products_File) Then
+            ' The old file is deleted only once the new one is complete, as File.Move needs the
+            ' target gone.
+            System.IO.File.Delete(Products_File)
+        End If
+        System.IO.File.Move(Products_File & ".tmp", Products_File)
 
 exit_write_products:
         Exit Function
 err_write_products:
         MsgBox(Err.Description)
+        If Not t Is Nothing Then t.Close()
         Resume exit_write_products
         Resume Next
     End Function
@@ -152,9 +157,8 @@ err_write_products:
         Dim bar_loc As String
         bar_loc = New String("\food" & outlet_dir & productsfilestem & bar_number)
         If File.Exists(bar_loc & ".txt") Then
-            ' File.Copy raises an error if the .tmp file is still there from an earlier run, and
-            ' the handler then only shows the message.
-            System.IO.File.Copy(bar_loc & ".txt", bar_loc & ".tmp")
+            ' A .tmp file still there from an earlier run is overwritten.
+            System.IO.File.Copy(bar_loc & ".txt", bar_loc & ".tmp", True)
             fs = File.OpenText(bar_loc & ".tmp")
         Else
             Exit Function
@@ -198,6 +202,13 @@ exit_append_products:
         Exit Function
 err_append_products:
         MsgBox(Err.Description)
+        If Not fs Is Nothing Then fs.Close()
+        If Not t Is Nothing Then
+            ' The .tmp copy still holds the file as it was before this append.
+            t.Close()
+            System.IO.File.Copy(bar_loc & ".tmp", bar_loc & ".txt", True)
+        End If
+        If System.IO.File.Exists(bar_loc & ".tmp") Then System.IO.File.Delete(bar_loc & ".tmp")
         Resume exit_append_products
         Resume Next
     End Function
@@ -228,9 +239,9 @@ err_append_products:
         While Not fs.EndOfStream
             strin = fs.ReadLine
             startpos = 1
-            ' Matching is by prefix, so a line whose code starts with this code, such as "123" for
-            ' "12", also counts as a match.
-            If Left(strin, thisProductCode.Length) = thisProductCode Then
+            ' Matching takes the whole code up to its comma, so a line whose code only starts
+            ' with this code, such as "123" for "12", does not count as a match.
+            If Left(strin, thisProductCode.Length + 1) = thisProductCode & "," Then
                 temp.Code = get_parameter(strin, True, False)
                 If barnum = 1 Then
                     temp.Description = get_parameter(strin, True, False)
@@ -238,7 +249,6 @@ err_append_products:
                     temp.SizeDesc = get_parameter(strin, True, False)
                     temp.SizeNumber = get_parameter(strin, False, False)
                     temp.Cost = get_parameter(strin, False, False)
-                    thisrecord = Val(get_parameter(strin, False, False))
                     temp.OpenItems = get_parameter(strin, False, False)
                     temp.OpenUnits = get_parameter(strin, False, False)
                     temp.Live = get_parameter(strin, False, False)
@@ -293,17 +303,21 @@ err_append_products:
                 t.WriteLine(strin)
             End If
         End While
-' Reached both at end of file and from the error handler, so the file swap below runs on either
-' path.
-err_write_product:
         t.Close()
         fs.Close()
         System.IO.File.Delete(Bar_loc)
         ' The old file is deleted first because File.Move raises an error if the target exists.
         System.IO.File.Move(Bar_loc & ".tmp", Bar_loc)
+' Reached both at end of file and from the error handler; the file swap above runs only at end
+' of file.
+err_write_product:
         Exit Function
 Write_Err:
         MsgBox(Err.Description)
+        If Not t Is Nothing Then t.Close()
+        If Not fs Is Nothing Then fs.Close()
+        ' The original file is kept and the partial copy removed, unless the original is already gone.
+        If System.IO.File.Exists(Bar_loc) Then System.IO.File.Delete(Bar_loc & ".tmp")
         Resume err_write_product
         Resume Next
     End Function
