@@ -168,7 +168,7 @@ Error_Handler:
         'display the restore form
         resto.ShowDialog()
 
-        get_outlets("\food")
+        If get_outlets("backup\food") = False Then list_count = 0
         create_index()
         load_outlets()
         'explicity set the selected_outlet_id to zero, before closing this form
