@@ -247,6 +247,7 @@ local_error:
         Dim p_num As Integer
         Dim disp As String
 
+        If Product_List.SelectedIndex < 0 Then Exit Sub
         ' Rows were added in p_index order starting at slot 1, hence the + 1.
         p_num = p_index(Product_List.SelectedIndex + 1)
         disp = Products(p_num).Code & Chr(13) & Chr(10) & Products(p_num).Description
