@@ -37,6 +37,9 @@ Public Class UnknownBarcodeForm
     End Sub
 
     Private Sub UnknownBarcodeForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' This runs before both branches, so the option checked below replaces it when the
+        ' form opens. Setting it also fires SearchRadioButton_CheckedChanged, which enables Next.
+        Me.SearchRB.Checked = True
         If last_product_code <> "" Then
             ' user has already scanned a product this session, so offer an option of assigning this barcode to that product
             Me.CurrentProductRB.Text = "Assign to product " & last_product_code
@@ -51,9 +54,6 @@ Public Class UnknownBarcodeForm
             Me.CurrentProductLabel.Visible = False
             Me.AssignRB.Checked = True
         End If
-        ' This runs after both branches, so "Search other outlets" is the option checked when the
-        ' form opens. Setting it also fires SearchRadioButton_CheckedChanged, which enables Next.
-        Me.SearchRB.Checked = True
     End Sub
 
     Private Sub AssignToCurrentProduct()
@@ -130,9 +130,13 @@ Public Class UnknownBarcodeForm
                 Prog.Maximum = FoodDir.GetDirectories("out*").Length
                 Prog.Visible = True
                 Prog.Value = 0
+                Me.Controls.Add(Prog)
+                Prog.BringToFront()
                 For Each Dir In FoodDir.GetDirectories("out*")
                     chunks = Dir.FullName.Split("\")
                     strOutlet = chunks(chunks.Length - 1).Replace("out", "").Replace("Out", "")
+                    Prog.Value += 1
+                    Prog.Refresh()
                     ' A master outlet was already searched in the first pass, so it is skipped
                     ' here. A masterOutlet of 0 means every folder is searched.
                     If masterOutlet = 0 Or (masterOutlet > 0 And Val(strOutlet) <> masterOutlet) Then
@@ -166,8 +170,7 @@ Public Class UnknownBarcodeForm
             selected_prodcode = "" ' indicates no product was selected
             If Not Utils.HasFreeBarcode(prod_index) Then
                 MsgBox("There are no available barcodes on that product", MsgBoxStyle.Information, "CalsaVex Food")
-            Else
-                Utils.AssignBarcode(prod_index, barcode, 0)
+            ElseIf Utils.AssignBarcode(prod_index, barcode, 0) Then
                 MsgBox("Successfully assigned barcode", MsgBoxStyle.Information, "Barcode assigned")
                 Main.Process_ProdCode(last_product_code)
                 Me.Close()
