@@ -129,11 +129,12 @@ Module Utils
         As Boolean
 
         ' Any runtime error goes to dberror, including a missing outlet file or a non-numeric
-        ' field passed to CInt, CLng or CSng. Changes made to Products before the error are kept.
+        ' field passed to CInt, CLng or CSng. A product still being added when the error occurs is
+        ' dropped; other changes made to Products before the error are kept.
         On Error GoTo dberror
         Dim fileloc As String
         Dim cfgloc As String
-        Dim iostream As System.IO.StreamReader
+        Dim iostream As System.IO.StreamReader = Nothing
         Dim linein As String
         Dim parts() As String
         Dim x As Integer
@@ -143,6 +144,7 @@ Module Utils
         Dim exit_loop As Boolean
         Dim tempstring As String
         Dim found_out_prod As Boolean = False
+        Dim adding_product As Boolean = False
         Dim outlet_name As String = ""
         Dim empty As Date
         Dim bc_factor As Single
@@ -163,6 +165,7 @@ Module Utils
             If parts.Length >= 21 Then
                 exit_loop = False
                 bc_factor = 0
+                found_out_prod = False
                 ' This compares the text exactly, so "0123" does not match a stored "123".
                 If parts(bc_codes.bc1) = barcode Or _
                     parts(bc_codes.bc2) = barcode Or _
@@ -189,22 +192,20 @@ Module Utils
                                     " (" & Products(prod_index).SizeDesc & _
                                     ") in this outlet. Copy barcodes to this product?", _
                                     MsgBoxStyle.YesNo, "Assign barcode?") = MsgBoxResult.Yes Then
-                                    ' CLng and CSng are used without Val here. An empty or
-                                    ' non-numeric field raises an error, jumps to dberror and
-                                    ' returns False. The import branches use Val, so blank fields
-                                    ' become 0, an empty slot.
-                                    Products(prod_index).Barcode1 = CLng(parts(bc_codes.bc1))
-                                    Products(prod_index).BCFactor1 = CSng(parts(bc_codes.bcfact1))
-                                    Products(prod_index).Barcode2 = CLng(parts(bc_codes.bc2))
-                                    Products(prod_index).BCFactor2 = CSng(parts(bc_codes.bcfact2))
-                                    Products(prod_index).Barcode3 = CLng(parts(bc_codes.bc3))
-                                    Products(prod_index).BCFactor3 = CSng(parts(bc_codes.bcfact3))
-                                    Products(prod_index).Barcode4 = CLng(parts(bc_codes.bc4))
-                                    Products(prod_index).BCFactor4 = CSng(parts(bc_codes.bcfact4))
-                                    Products(prod_index).Barcode5 = CLng(parts(bc_codes.bc5))
-                                    Products(prod_index).BCFactor5 = CSng(parts(bc_codes.bcfact5))
-                                    Products(prod_index).Barcode6 = CLng(parts(bc_codes.bc6))
-                                    Products(prod_index).BCFactor6 = CSng(parts(bc_codes.bcfact6))
+                                    ' Val is used here as in the import branches, so blank
+                                    ' fields become 0, an empty slot.
+                                    Products(prod_index).Barcode1 = CLng(Val(parts(bc_codes.bc1)))
+                                    Products(prod_index).BCFactor1 = CSng(Val(parts(bc_codes.bcfact1)))
+                                    Products(prod_index).Barcode2 = CLng(Val(parts(bc_codes.bc2)))
+                                    Products(prod_index).BCFactor2 = CSng(Val(parts(bc_codes.bcfact2)))
+                                    Products(prod_index).Barcode3 = CLng(Val(parts(bc_codes.bc3)))
+                                    Products(prod_index).BCFactor3 = CSng(Val(parts(bc_codes.bcfact3)))
+                                    Products(prod_index).Barcode4 = CLng(Val(parts(bc_codes.bc4)))
+                                    Products(prod_index).BCFactor4 = CSng(Val(parts(bc_codes.bcfact4)))
+                                    Products(prod_index).Barcode5 = CLng(Val(parts(bc_codes.bc5)))
+                                    Products(prod_index).BCFactor5 = CSng(Val(parts(bc_codes.bcfact5)))
+                                    Products(prod_index).Barcode6 = CLng(Val(parts(bc_codes.bc6)))
+                                    Products(prod_index).BCFactor6 = CSng(Val(parts(bc_codes.bcfact6)))
 
                                     write_Changes_File_BC(prod_index)
                                     Write_Products_File(1)
@@ -240,6 +241,7 @@ Module Utils
                                 ' False, so the scan moves on to the next line.
                                 If num_products < MAX_PRODS Then
                                     num_products += 1
+                                    adding_product = True
                                     ' Code generation is left to FindProducts.get_new_code.
                                     Products(num_products).Code = FindProducts.get_new_code()
                                     Products(num_products).Description = parts(cp_codes.descrip).Replace("""", "")
@@ -265,6 +267,7 @@ Module Utils
                                     Products(num_products).SizeCode = CInt(parts(cp_codes.sizecode))
                                     Products(num_products).CloseItems = 0
                                     Products(num_products).CloseUnits = 0
+                                    adding_product = False
 
                                     ' The result is not checked here. A conflicting barcode only
                                     ' produces a warning, and the import continues.
@@ -303,6 +306,7 @@ Module Utils
                                 MsgBoxStyle.YesNo, "Import product") = MsgBoxResult.Yes Then
                                 If num_products < MAX_PRODS Then
                                     num_products += 1
+                                    adding_product = True
                                     ' No product here uses this code, so the other outlet's code
                                     ' is kept.
                                     Products(num_products).Code = parts(cp_codes.code)
@@ -329,6 +333,7 @@ Module Utils
                                     Products(num_products).SizeCode = CInt(parts(cp_codes.sizecode))
                                     Products(num_products).CloseItems = 0
                                     Products(num_products).CloseUnits = 0
+                                    adding_product = False
 
                                     checkImportBarcodes(Products(num_products))
 
@@ -364,6 +369,8 @@ Module Utils
         Return searchOutlet
 dberror:
         If showerrors Then MsgBox(Err.Description)
+        If iostream IsNot Nothing Then iostream.Close()
+        If adding_product Then num_products -= 1
         Err.Clear()
         Return False
     End Function
