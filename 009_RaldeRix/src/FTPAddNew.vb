@@ -32,8 +32,8 @@ Public Class FTPAddNew
 
             ' IsNumeric accepts values like "2.5" or "-1", so those are rejected by their
             ' characters.
-            If Not IsNumeric(FTPPort.Text) Or FTPPort.Text.Contains(".") Or FTPPort.Text.Contains("-") Then
-                MsgBox("Port must be a positive whole number")
+            If Not IsNumeric(FTPPort.Text) Or FTPPort.Text.Contains(".") Or FTPPort.Text.Contains("-") Or Val(FTPPort.Text) < 1 Or Val(FTPPort.Text) > 65535 Then
+                MsgBox("Port must be a whole number from 1 to 65535")
             ElseIf FTPUsername.Text = "" Then
                 MsgBox("Username cannot be blank")
             ElseIf FTPPassword.Text = "" Then
