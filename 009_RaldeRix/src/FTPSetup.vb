@@ -17,7 +17,7 @@ Friend Class FTPSetup
 
         save = False
         ftp_settings_table = get_server_details()
-        If ftp_settings_table Is Nothing Or ftp_settings_table.Rows.Count = 0 Then
+        If ftp_settings_table Is Nothing OrElse ftp_settings_table.Rows.Count = 0 Then
         Else
             ServerNameCB.DataSource = ftp_settings_table
             ServerNameCB.DisplayMember = "F1"
@@ -25,7 +25,7 @@ Friend Class FTPSetup
         End If
 
         ' Get the index of the table row that has the default flag set
-        For index As Integer = 0 To ftp_settings_table.Rows.Count - 1
+        For index As Integer = 0 To If(ftp_settings_table Is Nothing, -1, ftp_settings_table.Rows.Count - 1)
             ' If several rows have F7 set to 1, the last one wins; if none has, defaultIndex keeps
             ' its previous value.
             If ftp_settings_table.Rows(index)("F7") = 1 Then
@@ -231,15 +231,16 @@ StripSpaces:
 
             ' Remove the selected server
             ftp_settings_table = ServerNameCB.DataSource
-            ftp_settings_table.Rows(ServerNameCB.SelectedIndex).Delete()
+            Dim deletedIndex As Integer = ServerNameCB.SelectedIndex
+            ftp_settings_table.Rows(deletedIndex).Delete()
             ftp_settings_table.AcceptChanges()
 
             ' Delete followed by AcceptChanges removes the row outright, so later rows move up one
             ' place and defaultIndex must follow. Example: default at 3, delete row 1, default
             ' becomes 2. Deleting the default row itself falls back to row 0.
-            If (defaultIndex = ServerNameCB.SelectedIndex) Then
+            If (defaultIndex = deletedIndex) Then
                 defaultIndex = 0
-            ElseIf defaultIndex > ServerNameCB.SelectedIndex Then
+            ElseIf defaultIndex > deletedIndex Then
                 defaultIndex -= 1
             End If
 
