@@ -19,7 +19,7 @@ Module FTP_settings
                 If IsDBNull(row("F2")) Then
                     row("F2") = ""
                 End If
-                If IsDBNull(row("F3")) Then
+                If IsDBNull(row("F3")) AndAlso dt.Columns("F3").DataType Is GetType(String) Then
                     row("F3") = ""
                 End If
                 If IsDBNull(row("F4")) Then
@@ -31,16 +31,16 @@ Module FTP_settings
                 If IsDBNull(row("F6")) Then
                     row("F6") = ""
                 End If
-                If IsDBNull(row("F7")) Then
+                If IsDBNull(row("F7")) AndAlso dt.Columns("F7").DataType Is GetType(String) Then
                     row("F7") = ""
                 End If
 
 
                 ' Only a row whose default flag is 1 loads the globals. If several rows are
                 ' flagged, the last one read wins, and if none are, nothing changes.
-                If row("F7") = 1 Then
+                If row("F7").ToString() = "1" Then
                     FTP_Address = row("F2")
-                    FTP_Port = row("F3")
+                    FTP_Port = row("F3").ToString()
                     FTP_Username = row("F4")
                     FTP_Password = row("F5")
                     FTP_StartFolder = row("F6")
@@ -62,7 +62,7 @@ Module FTP_settings
 
         ' A missing or zero-length settings file gets one default entry so the query below always
         ' has a row to read.
-        If files.file_exists("C:\Stocks8\" & settings_file_name) = False Or My.Computer.FileSystem.GetFileInfo("C:\Stocks8\" & settings_file_name).Length = 0 Then
+        If files.file_exists("C:\Stocks8\" & settings_file_name) = False OrElse My.Computer.FileSystem.GetFileInfo("C:\Stocks8\" & settings_file_name).Length = 0 Then
 
             Dim outFile1 As StreamWriter
             outFile1 = My.Computer.FileSystem.OpenTextFileWriter("C:\Stocks8\" & settings_file_name, True, System.Text.Encoding.ASCII)
@@ -165,6 +165,8 @@ Whoa:
                 ResultList.Add(ResultStr)
                 ResultStr = reader.ReadLine()
             End While
+            reader.Close()
+            response.Close()
 
             ' Assign to array to return
             retList = ResultList.ToArray()
@@ -262,21 +264,19 @@ Whoa:
             request.Credentials = New NetworkCredential(FTP_Username, FTP_Password)
 
             ' read file into a stream
-            Dim sourceStream As New StreamReader(local_filename)
-            ' The file is read as text and re-encoded as UTF-8 before sending, so the bytes
-            ' uploaded can differ from the bytes on disk.
-            Dim fileContents As Byte() = System.Text.Encoding.UTF8.GetBytes(sourceStream.ReadToEnd())
-            sourceStream.Close()
-            ' ContentLength is the encoded byte count. For example, "abc" gives 3.
+            Dim fileContents As Byte() = File.ReadAllBytes(local_filename)
+            ' ContentLength is the file size in bytes.
             request.ContentLength = fileContents.Length
 
             ' Stream stuff to the ftp
-            Dim requestStream As Stream = request.GetRequestStream()
-            requestStream.Write(fileContents, 0, fileContents.Length)
-            requestStream.Close()
+            Using requestStream As Stream = request.GetRequestStream()
+                requestStream.Write(fileContents, 0, fileContents.Length)
+                requestStream.Close()
+            End Using
 
             ' get response
             response = DirectCast(request.GetResponse(), FtpWebResponse)
+            response.Close()
 
             retFlag = True
         Catch whoa As Exception
