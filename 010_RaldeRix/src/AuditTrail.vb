@@ -22,8 +22,8 @@ Module AuditTrail
         mystring = mystring.Replace(vbCr, " | ")
         mystring = mystring.Replace(vbLf, " | ")
 
-        ' "hh" is 12-hour time with no AM/PM marker.
-        PrintLine(1, Format(Now(), "dd-MMM-yy"), TAB(12), Format(Now(), "hh:mm"), TAB(20), doingwhich, TAB(23), OutletID, TAB(32), OutletName, TAB(62), mystring)
+        ' "HH" is 24-hour time.
+        PrintLine(1, Format(Now(), "dd-MMM-yy"), TAB(12), Format(Now(), "HH:mm"), TAB(20), doingwhich, TAB(23), OutletID, TAB(32), OutletName, TAB(62), mystring)
 
 
 nogofix:
