@@ -117,6 +117,8 @@ Friend Class FTPSetup
                         Else
                             Exit Sub
                         End If
+                    Case vbCancel
+                        Exit Sub
                 End Select
             End If
         End If
@@ -169,6 +171,11 @@ Friend Class FTPSetup
                     .DataSource.rows(.SelectedIndex)("F7") = 1
                     defaultIndex = ServerNameCB.SelectedIndex
                     defaultSet = True
+                    For index = 0 To (ServerNameCB.Items.Count - 1)
+                        If Not index = ServerNameCB.SelectedIndex Then
+                            .DataSource.rows(index)("F7") = 0
+                        End If
+                    Next
                 Else
                     .DataSource.rows(.SelectedIndex)("F7") = 0
                 End If
@@ -195,6 +202,7 @@ Friend Class FTPSetup
                     If defaultSet = True Then
                         If defaultIndex = ServerNameCB.SelectedIndex Then
                             defaultIndex = 0
+                            defaultSet = False
                         ElseIf defaultIndex > ServerNameCB.SelectedIndex Then
                             defaultIndex -= 1
                         End If
@@ -221,6 +229,8 @@ Friend Class FTPSetup
                         Else
                             Exit Sub
                         End If
+                    Case vbCancel
+                        Exit Sub
                 End Select
             End If
         End If
@@ -406,6 +416,7 @@ Friend Class FTPSetup
             tbl.AcceptChanges()
             save_ftp_settings(tbl)
             Call FTPSetup_Load(Me, New System.EventArgs())
+            addingServer = False
         End If
     End Sub
 
@@ -466,6 +477,7 @@ Friend Class FTPSetup
                     If defaultSet = True Then
                         If defaultIndex = ServerNameCB.SelectedIndex Then
                             defaultIndex = 0
+                            defaultSet = False
                         ElseIf defaultIndex > ServerNameCB.SelectedIndex Then
                             defaultIndex -= 1
                         End If
@@ -548,6 +560,7 @@ Friend Class FTPSetup
                     If defaultSet = True Then
                         If defaultIndex = ServerNameCB.SelectedIndex Then
                             defaultIndex = 0
+                            defaultSet = False
                         ElseIf defaultIndex > ServerNameCB.SelectedIndex Then
                             defaultIndex -= 1
                         End If
@@ -574,27 +587,29 @@ Friend Class FTPSetup
                         Else
                             Exit Sub
                         End If
+                    Case vbCancel
+                        Exit Sub
                 End Select
             End If
-            ' Writes the same nine-field layout as Add New, with the fixed hosted name.
-            System.IO.File.AppendAllText("C:\Stocks8\" & RaldeRix.FTP_settings.settings_file_name, Chr(34) + "Welvenex Hosted" + Chr(34) + "," + Chr(34) + "" + Chr(34) + "," + "0" + "," + Chr(34) + "" + Chr(34) + "," + Chr(34) + "" + Chr(34) + "," + Chr(34) + "" + Chr(34) + "," + "0" + "," + Chr(34) + "" + Chr(34) + "," + "1")
-
-            ServerNameCB.DataSource = RaldeRix.FTP_settings.get_server_details
-            ServerNameCB.DisplayMember = "F1"
-            ServerNameCB.ValueMember = "F1"
-
-            'Select index, fill new line with default values
-            ServerNameCB.SelectedIndex = ServerNameCB.DataSource.Rows.Count - 1
-            Call ServerNameCB_DropDownClosed(Me, New System.EventArgs())
-            DefaultCheckBox.Checked = False
-            DefaultCheckBox.Enabled = False
-
-            'hook up combo
-            Dim tbl2 As DataTable = DirectCast(ServerNameCB.DataSource, DataTable)
-            save_ftp_settings(tbl2)
-            ServerNameCB.DataSource = tbl2
-            addingServer = True
         End If
+        ' Writes the same nine-field layout as Add New, with the fixed hosted name.
+        System.IO.File.AppendAllText("C:\Stocks8\" & RaldeRix.FTP_settings.settings_file_name, Chr(34) + "Welvenex Hosted" + Chr(34) + "," + Chr(34) + "" + Chr(34) + "," + "0" + "," + Chr(34) + "" + Chr(34) + "," + Chr(34) + "" + Chr(34) + "," + Chr(34) + "" + Chr(34) + "," + "0" + "," + Chr(34) + "" + Chr(34) + "," + "1")
+
+        ServerNameCB.DataSource = RaldeRix.FTP_settings.get_server_details
+        ServerNameCB.DisplayMember = "F1"
+        ServerNameCB.ValueMember = "F1"
+
+        'Select index, fill new line with default values
+        ServerNameCB.SelectedIndex = ServerNameCB.DataSource.Rows.Count - 1
+        Call ServerNameCB_DropDownClosed(Me, New System.EventArgs())
+        DefaultCheckBox.Checked = False
+        DefaultCheckBox.Enabled = False
+
+        'hook up combo
+        Dim tbl2 As DataTable = DirectCast(ServerNameCB.DataSource, DataTable)
+        save_ftp_settings(tbl2)
+        ServerNameCB.DataSource = tbl2
+        addingServer = True
 
     End Sub
 End Class
