@@ -21,10 +21,10 @@ Module settings
                     MsgBox("Network path set to  " & vbCr & vbCr & db_name, MsgBoxStyle.Information, productname)
                     HomeDir = db_name
                 Else
-                    MsgBox("Network path not found  " & vbCr & vbCr & db_name & vbCr & vbCr & "defaulting to " & defhomedir, MsgBoxStyle.Exclamation, productname)
                     HomeDir = "C:\Stocks8"
                 End If
             Else
+                MsgBox("Network path not found  " & vbCr & vbCr & db_name & vbCr & vbCr & "defaulting to " & defhomedir, MsgBoxStyle.Exclamation, productname)
                 HomeDir = "C:\Stocks8"
             End If
         End If
