@@ -35,8 +35,8 @@ Public Class FTPAddNew
 
         ' This runs after the blank port is defaulted, so "21" always passes. Rejecting "." and
         ' "-" turns away decimals and negatives that IsNumeric accepts.
-        If IsNumeric(FTPPort.Text) = False Or FTPPort.Text.Contains(".") = True Or FTPPort.Text.Contains("-") = True Then
-            MsgBox("Port must be a positive whole number")
+        If IsNumeric(FTPPort.Text) = False Or FTPPort.Text.Contains(".") = True Or FTPPort.Text.Contains("-") = True Or Val(FTPPort.Text) < 1 Or Val(FTPPort.Text) > 65535 Then
+            MsgBox("Port must be a whole number from 1 to 65535")
             Exit Sub
         ElseIf FTPUsername.Text = "" Then
             MsgBox("Username cannot be blank")
