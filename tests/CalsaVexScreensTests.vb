@@ -475,6 +475,9 @@ Partial Public Class CalsaVexTests
                                add.P_SizeDesc.Text = "Bottle"
                                add.P_SellingPrice.Text = "4.5"
                                add.Items.Text = "3"
+                               ' an Esc that moved back a box does not let the mouse's Add skip the checks
+                               add.GetType().GetMethod("AddProduct_KeyDown", Instance).Invoke(add, {add, New KeyEventArgs(Keys.Escape)})
+                               Press(add, add.P_Desc, Keys.Escape)
                                UI.Click(add.AddButton)
                                add.P_Code.Text = "CID02"
                                UI.Click(add.AddButton)

@@ -532,6 +532,8 @@ Public Class AddProduct
 
     Private Sub AddButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
 
+        ' A mouse click raises no KeyDown, so an earlier Esc is cleared here.
+        escape_hit = False
         If check_code() Then Add_Product()
 
     End Sub
@@ -666,6 +668,14 @@ Public Class AddProduct
         Units.Text = ""
         Units.Visible = False
         UnitsLabel.Visible = False
+        ' An imported product's barcodes, weights and size code go with it, not with the next one.
+        For i As Integer = 0 To 6
+            barcodes(i) = 0
+            factors(i) = 1
+        Next i
+        emptyweight = 0
+        fullwieght = 0
+        sizecode = 1
     End Sub
 
     ''' <summary>
