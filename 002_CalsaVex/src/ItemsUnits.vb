@@ -67,7 +67,7 @@ Public Class ItemsUnits
                     ' For a multi-size product, a leading decimal point means zero packs, and
                     ' entry moves straight to Units.
                     Items.Text = "0"
-                    Units.Focus()
+                    Me.ActiveControl = Units
                 End If
             End If
             count_first_digit = ""
@@ -168,7 +168,7 @@ Public Class ItemsUnits
                 Else
                     new_Items = Fix(new_stuff)
                     If new_items_multiplier <> 1 Then
-                        Items.Text = new_Items & "x" & new_items_multiplier
+                        Items.Text = Items.Text & "x" & new_items_multiplier
                     End If
                     ' Pack counts of a multi-size product must be whole numbers. A fraction keeps
                     ' focus in Items.
