@@ -16,11 +16,11 @@ Public Class Packs
 
         ' An empty entry counts as zero packs, not an error.
         If IsNumeric(Items.Text) Or Items.Text = "" Then
-            If Val(Items.Text) = Fix(Val(Items.Text)) Then
+            If Items.Text = "" OrElse CDbl(Items.Text) = Fix(CDbl(Items.Text)) Then
                 If Items.Text = "" Then
                     flt_items = 0
                 Else
-                    flt_items = Val(Items.Text)
+                    flt_items = CDbl(Items.Text)
                 End If
                 ' The count is whole, but bcfactor may be fractional, and the remainder becomes
                 ' units. Example: 3 packs at 0.5 give 1.5, so 1 item and 500 units when SizeNumber
