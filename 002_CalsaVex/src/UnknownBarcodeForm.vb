@@ -165,8 +165,12 @@ Public Class UnknownBarcodeForm
             pb.Maximum = outlet_directory.GetDirectories("out*").Length
             pb.Visible = True
             pb.Value = 0
+            Me.Controls.Add(pb)
+            pb.BringToFront()
             For Each od In outlet_directory.GetDirectories("out*")
                 ot = od.Name.Replace("out", "").Replace("Out", "")
+                pb.Value += 1
+                pb.Refresh()
 
                 ' Skips the master outlet, which was already searched above. With no master
                 ' outlet, every outlet is searched.
