@@ -426,6 +426,7 @@ Partial Public Class CalsaVexTests
                            End Sub
         UI.Click(main.SellPriceButton)
         Assert.Contains("CHGSP,WIN01,1,1250.00", File.ReadAllLines(Outlet & "\hh_change.txt"))
+        Assert.Contains(",0,1250.00,", File.ReadAllLines(Outlet & "\HH_Products1.TXT").Single(Function(l) l.StartsWith("WIN01,")))
     End Sub
 
     <Fact>

@@ -220,7 +220,7 @@ Read_Products_File_Err:
                     "," & CStr(Products(i).Subsection) & "," & Chr(34) & Products(i).SizeDesc & Chr(34) & "," & CStr(Products(i).SizeNumber) & _
                     "," & CStr(Products(i).UOM) & "," & "0.00," & CStr(Products(i).OpenItems) & "," & CStr(Products(i).OpenUnits) & "," & _
                     CStr(Products(i).TransItems) & "," & CStr(Products(i).TransUnits) & "," & _
-                    FormatNumber(Products(i).SellingPrice, 2) & "," & CStr(mon) & "," & _
+                    FormatNumber(Products(i).SellingPrice, 2, , , TriState.False) & "," & CStr(mon) & "," & _
                     CStr(Products(i).Barcode1) & "," & CStr(Products(i).BCFactor1) & "," & _
                     CStr(Products(i).Barcode2) & "," & CStr(Products(i).BCFactor2) & "," & _
                     CStr(Products(i).Barcode3) & "," & CStr(Products(i).BCFactor3) & "," & _
@@ -233,7 +233,7 @@ Read_Products_File_Err:
                 ' Here Live is written with CStr as True or False. CBool reads back both this form
                 ' and 1/0.
                 afile.WriteLine(Products(i).Code & "," & CStr(Products(i).OpenItems) & "," & CStr(Products(i).OpenUnits) & "," & _
-                        CStr(Products(i).TransItems) & "," & CStr(Products(i).TransUnits) & "," & FormatNumber(Products(i).SellingPrice, 2) & "," & CStr(Products(i).Live))
+                        CStr(Products(i).TransItems) & "," & CStr(Products(i).TransUnits) & "," & FormatNumber(Products(i).SellingPrice, 2, , , TriState.False) & "," & CStr(Products(i).Live))
             End If
         Next
         afile.Close()
@@ -301,7 +301,7 @@ Write_Products_File1_Err:
                         "," & CStr(Products(i).Subsection) & "," & Chr(34) & Products(i).SizeDesc & Chr(34) & "," & CStr(Products(i).SizeNumber) & _
                         "," & CStr(Products(i).UOM) & "," & "0.00," & CStr(Products(i).OpenItems) & "," & CStr(Products(i).OpenUnits) & "," & _
                         CStr(Products(i).TransItems) & "," & CStr(Products(i).TransUnits) & "," & _
-                        FormatNumber(Products(i).SellingPrice, 2) & ",1," & _
+                        FormatNumber(Products(i).SellingPrice, 2, , , TriState.False) & ",1," & _
                         CStr(Products(i).Barcode1) & "," & CStr(Products(i).BCFactor1) & "," & _
                         CStr(Products(i).Barcode2) & "," & CStr(Products(i).BCFactor2) & "," & _
                         CStr(Products(i).Barcode3) & "," & CStr(Products(i).BCFactor3) & "," & _
@@ -312,7 +312,7 @@ Write_Products_File1_Err:
                         CStr(Products(i).OpticWeight) & "," & CStr(Products(i).SizeCode))
                 Else
                     afile.WriteLine(Products(i).Code & "," & CStr(Products(i).OpenItems) & "," & CStr(Products(i).OpenUnits) & "," & _
-                    CStr(Products(i).TransItems) & "," & CStr(Products(i).TransUnits) & "," & FormatNumber(Products(i).SellingPrice, 2) & ",1")
+                    CStr(Products(i).TransItems) & "," & CStr(Products(i).TransUnits) & "," & FormatNumber(Products(i).SellingPrice, 2, , , TriState.False) & ",1")
                 End If
             End If
 
@@ -427,7 +427,7 @@ Append_Products_File_Err:
                         "," & CStr(feedelement.Subsection) & "," & Chr(34) & feedelement.SizeDesc & Chr(34) & "," & CStr(feedelement.SizeNumber) & _
                         "," & CStr(feedelement.UOM) & "," & "0.00," & CStr(feedelement.OpenItems) & "," & CStr(feedelement.OpenUnits) & "," & _
                         CStr(feedelement.TransItems) & "," & CStr(feedelement.TransUnits) & "," & _
-                        FormatNumber(feedelement.SellingPrice, 2) & "," & CStr(mon) & "," & _
+                        FormatNumber(feedelement.SellingPrice, 2, , , TriState.False) & "," & CStr(mon) & "," & _
                         CStr(feedelement.Barcode1) & "," & CStr(feedelement.BCFactor1) & "," & _
                         CStr(feedelement.Barcode2) & "," & CStr(feedelement.BCFactor2) & "," & _
                         CStr(feedelement.Barcode3) & "," & CStr(feedelement.BCFactor3) & "," & _
@@ -449,7 +449,7 @@ Append_Products_File_Err:
                     feedelement.CloseItems = 0
                     feedelement.CloseUnits = 0
                     afile.WriteLine(feedelement.Code & "," & CStr(feedelement.OpenItems) & "," & CStr(feedelement.OpenUnits) & "," & _
-                             CStr(feedelement.TransItems) & "," & CStr(feedelement.TransUnits) & "," & FormatNumber(feedelement.SellingPrice, 2) & "," & CStr(feedelement.Live))
+                             CStr(feedelement.TransItems) & "," & CStr(feedelement.TransUnits) & "," & FormatNumber(feedelement.SellingPrice, 2, , , TriState.False) & "," & CStr(feedelement.Live))
                 End If
             Else
                 afile.WriteLine(aline)
