@@ -73,12 +73,22 @@ Public Class StockManagerTests
     End Sub
 
     <Fact>
-    Public Sub Receive_WithMoreMatchesThanItHolds_WritesNoFlag()
+    Public Sub Receive_WithMoreMatchesThanItHoldsOrAFailedDownload_WritesNoFlag()
         For i = 1 To 52
             Server.Put("/rl/remote/outlet1_" & i & ".txt")
         Next
 
         Dim run = Transfer("receive", fileOrOutlet:="1")
+
+        Assert.True(run.Ended, run.Output)
+        Assert.False(File.Exists("C:\Stocks8\rl_ftp_flag.txt"))
+
+        ' a file the server's user may not read
+        Server.Clear()
+        Server.Put("/rl/remote/outlet1.zip")
+        Process.Start("chmod", "000 " & Server.Local("/rl/remote/outlet1.zip")).WaitForExit()
+
+        run = Transfer("receive", fileOrOutlet:="1")
 
         Assert.True(run.Ended, run.Output)
         Assert.False(File.Exists("C:\Stocks8\rl_ftp_flag.txt"))

@@ -179,6 +179,8 @@ Module FTP_functions
         Catch ex As Exception
             MessageBox.Show(ex.Message)
             MessageBox.Show("Error receiving file - you should try this again.")
+            Main.StatusLabel.Text = "Ready"
+            Return False
         End Try
 
         Main.StatusLabel.Text = "Ready"
