@@ -313,20 +313,20 @@ Partial Friend Class Main_Renamed
 
 
         If no_double_click() <> 0 Then
-            If System.IO.File.Exists(progPathX64 & "\RustDesk" & programs(10)) Then
+            If System.IO.File.Exists(progPathX64 & "\RustDesk" & programs(tvprog)) Then
                 ' Wait is False, so the launcher does not block on the remote-support tool.
-                Shell(progPathX64 & "\RustDesk" & programs(10), AppWinStyle.NormalFocus, False)
+                Shell(progPathX64 & "\RustDesk" & programs(tvprog), AppWinStyle.NormalFocus, False)
             Else
 
-                If System.IO.File.Exists(progPathX86 & "\RustDesk" & programs(10)) Then
-                    Shell(progPathX86 & "\RustDesk" & programs(10), AppWinStyle.NormalFocus, False)
+                If System.IO.File.Exists(progPathX86 & "\RustDesk" & programs(tvprog)) Then
+                    Shell(progPathX86 & "\RustDesk" & programs(tvprog), AppWinStyle.NormalFocus, False)
                 Else
-                    If Not System.IO.File.Exists(My.Settings.stockspath & programs(10)) Then
-                        If System.IO.File.Exists(My.Settings.stockspath & "\progbackup" & programs(10)) Then
-                            FileCopy((My.Settings.stockspath & "\progbackup") & programs(10), My.Settings.stockspath & programs(10))
+                    If Not System.IO.File.Exists(My.Settings.stockspath & programs(tvprog)) Then
+                        If System.IO.File.Exists(My.Settings.stockspath & "\progbackup" & programs(tvprog)) Then
+                            FileCopy((My.Settings.stockspath & "\progbackup") & programs(tvprog), My.Settings.stockspath & programs(tvprog))
                         Else
 
-                            MsgBox("Program file not found " & CR & CR & My.Settings.stockspath & programs(10) & CR & CR & "You should contact Welvenex Technology", MsgBoxStyle.Critical, "StockManager")
+                            MsgBox("Program file not found " & CR & CR & My.Settings.stockspath & programs(tvprog) & CR & CR & "You should contact Welvenex Technology", MsgBoxStyle.Critical, "StockManager")
                             Exit Sub
 
                         End If
@@ -334,7 +334,7 @@ Partial Friend Class Main_Renamed
 
 
                     Try
-                        Shell(My.Settings.stockspath & programs(10), AppWinStyle.NormalFocus, False)
+                        Shell(My.Settings.stockspath & programs(tvprog), AppWinStyle.NormalFocus, False)
                     Catch ex As Exception
                         MsgBox("Could not lauch remote support. Contact Welvenex Technology.")
                     End Try
