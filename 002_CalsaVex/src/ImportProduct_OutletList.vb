@@ -42,13 +42,7 @@ Public Class ImportProduct_OutletList
 
             ' An escaped keyboard shows no product list.
             If kb_escape = True Then
-                code_search = lcode
-                desc_search = ldesc
-                bin_search = lbin
-                sect_search = lsect
-                sect_desc_search = lsectdesc
-                count_order_search = lorder
-                search_prefix = lprefix
+
             Else
                 ' Cleared first so that only a pick made in this product list closes this dialog;
                 ' otherwise it stays open for another outlet.
@@ -64,17 +58,17 @@ Public Class ImportProduct_OutletList
                 ImportProduct_ProductListform.Dispose()
                 ImportProduct_ProductListform = Nothing
                 searching = False
-                code_search = lcode
-                desc_search = ldesc
-                bin_search = lbin
-                sect_search = lsect
-                sect_desc_search = lsectdesc
-                count_order_search = lorder
-                search_prefix = lprefix
                 If import_prod_selected = True Then
                     Me.Close()
                 End If
             End If
+            code_search = lcode
+            desc_search = ldesc
+            bin_search = lbin
+            sect_search = lsect
+            sect_desc_search = lsectdesc
+            count_order_search = lorder
+            search_prefix = lprefix
         End If
     End Sub
 
