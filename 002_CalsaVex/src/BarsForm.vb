@@ -1,5 +1,8 @@
 Public Class BarsForm
 
+    ' The bar number of list row 0, set by BarsForm_Load.
+    Private First As Integer
+
     Private Sub BarsForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         ' Works while the list has focus because KeyPreview is set.
@@ -10,7 +13,7 @@ Public Class BarsForm
     Private Sub BarsForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim Bar_Name As String
-        Dim First, Last, i As Integer
+        Dim Last, i As Integer
 
         ' With more than one bar, the list row equals the bar index; otherwise only bar 1 is
         ' listed, in row 0.
@@ -47,8 +50,8 @@ Public Class BarsForm
     Private Sub ChangeButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChangeButton.Click
 
         If BarList.SelectedIndex <> -1 Then
-            If BarList.SelectedIndex <> Bar_ID Then
-                Change_Bar(BarList.SelectedIndex)
+            If BarList.SelectedIndex + First <> Bar_ID Then
+                Change_Bar(BarList.SelectedIndex + First)
             Else
                 MsgBox("You are already counting in the cellar.", , "CalsaVex")
             End If
@@ -62,8 +65,8 @@ Public Class BarsForm
 
         If (e.KeyCode = Keys.Enter) Then
             If BarList.SelectedIndex <> -1 Then
-                If BarList.SelectedIndex <> Bar_ID Then
-                    Change_Bar(BarList.SelectedIndex)
+                If BarList.SelectedIndex + First <> Bar_ID Then
+                    Change_Bar(BarList.SelectedIndex + First)
                 Else
                     MsgBox("You are already counting in the cellar.", , "CalsaVex")
                 End If
