@@ -164,9 +164,9 @@ Error_Handler:
 
     End Function
     Private Sub RestoreButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestoreButton.Click
-        Dim resto As New Restore
-        'display the restore form
-        resto.ShowDialog()
+        If Outlet_List.SelectedIndex < 0 And Not RestoreAll.Checked Then Exit Sub
+        'restore the chosen outlet, or all of them when RestoreAll is ticked
+        FileCommon.restore_files_from_autobackup(If(RestoreAll.Checked, 0, Outlets(p_index(Outlet_List.SelectedIndex + 1)).Outlet_ID))
 
         If get_outlets("backup\food") = False Then list_count = 0
         create_index()
