@@ -329,8 +329,8 @@ L1:
     End Function
 
     ''' <summary>
-    ''' Removes only files directly inside each folder. Directory.Delete without recursion raises an
-    ''' error for a folder that still has subfolders, which ends the loop through the handler.
+    ''' Removes only files directly inside each folder, then the folder. The dated backups folder,
+    ''' which holds subfolders, is left as it is.
     ''' </summary>
     Function remove_files_from_backup() As Integer
         Dim dirArray() As String
@@ -338,6 +338,7 @@ L1:
         dirArray = Directory.GetDirectories("backup\liquor")
         On Error GoTo L1
         For Each dir As String In dirArray
+            If dir.IndexOf("backups") > -1 Then Continue For
             fileArray = Directory.GetFiles(dir)
             For Each foundFile As String In fileArray
                 If File.Exists(foundFile) Then

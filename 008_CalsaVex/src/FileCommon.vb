@@ -287,9 +287,8 @@ errhead:
     End Function
 
     ''' <summary>
-    ''' Deletes the files in each direct subfolder of backup\food, then the folder itself.
-    ''' Directory.Delete is not recursive, so a folder that still holds subfolders raises an error,
-    ''' and the handler ends the loop.
+    ''' Deletes the files in each direct subfolder of backup\food, then the folder itself. The
+    ''' dated backups folder, which holds subfolders, is left as it is.
     ''' </summary>
     Public Function remove_files_from_backup() As Integer
         Dim thisdir As String
@@ -304,7 +303,8 @@ errhead:
 
         For Each thisdir In dirs
 
-
+            ' don't clear the backups within a backup
+            If thisdir.IndexOf("backups") > -1 Then Continue For
             backupfilelist = IO.Directory.GetFiles(thisdir)
 
             For Each backupfile In backupfilelist
