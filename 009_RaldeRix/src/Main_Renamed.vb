@@ -83,13 +83,13 @@ Friend Class Main_Renamed
 		If logged_in Then
 			SendButton.Enabled = True
             path = HomeDir & "\hhcomms\" & outletdir_PC
-			' Send needs both the outlet transfer folder and its hh_config.txt. Retrieve is set
+			' Send needs both the outlet transfer folder and its config file. Retrieve is set
 			' separately from the server listing.
 			If Not path_exists(path) Then
 				MsgBox("No files to send. Have you done a 'Prepare Data' in CalsaVex?")
 				SendButton.Enabled = False
 			Else
-                path = HomeDir & "\hhcomms\" & outletdir_PC & "\hh_config.txt"
+                path = HomeDir & "\hhcomms\" & outletdir_PC & "\" & hh_prefix & "_config.txt"
                 If Not file_exists(path) Then
                     MsgBox("No files to send. Have you done a 'Prepare Data' in CalsaVex?")
                     SendButton.Enabled = False
@@ -470,14 +470,14 @@ L1:
                             End If
                         End If
                     Next thisfile
-                    ' Each handheld must deliver both its audit1 and count1 files, or the whole
-                    ' retrieve is treated as failed.
-                    outdir = outpath & outletdir_PC & "hh" & this & "_audit1.txt"
-                    If Not file_exists(outdir) Then
+                    ' Each handheld must deliver both its audit (audit1, or audit as food keeps it)
+                    ' and count1 files, or the whole retrieve is treated as failed.
+                    outdir = outpath & outletdir_PC & hh_prefix & this & "_audit1.txt"
+                    If Not (file_exists(outdir) Or file_exists(outdir.Replace("_audit1.txt", "_audit.txt"))) Then
                         res = -1
                         add_to_audit_trail("Failed to retrieve audit trail for hh " & this)
                     End If
-                    outdir = outpath & outletdir_PC & "hh" & this & "_count1.txt" ' if no stock then we have nowhere to record receipts
+                    outdir = outpath & outletdir_PC & hh_prefix & this & "_count1.txt" ' if no stock then we have nowhere to record receipts
                     If Not file_exists(outdir) Then
                         res = -1
                         add_to_audit_trail("Failed to retrieve count file for hh " & this)
@@ -541,13 +541,13 @@ L1:
         If Not path_exists(HomeDir & "\out" & OutletID & "\hhcomms") Then MkDir(HomeDir & "\out" & OutletID & "\hhcomms")
 		
         ' Every file in hhcomms\outN is copied to outN\hhcomms by swapping the two path segments.
-        ' For example, "...\hhcomms\Out4\hh3_count1.txt" becomes
-        ' "...\Out4\hhcomms\hh3_count1.txt". String.Replace is case-sensitive, so the segment must
+        ' For example, "...\hhcomms\out4\hh3_count1.txt" becomes
+        ' "...\out4\hhcomms\hh3_count1.txt". String.Replace is case-sensitive, so the segment must
         ' match the casing in the found path.
         For Each foundFile As String In My.Computer.FileSystem.GetFiles(HomeDir & "\hhcomms\out" & OutletID)
             this = foundFile
-            destinationDirectory = "hhcomms\Out" & OutletID
-            sourceDirectory = "Out" & OutletID & "\hhcomms"
+            destinationDirectory = "hhcomms\out" & OutletID
+            sourceDirectory = "out" & OutletID & "\hhcomms"
             this = this.Replace(destinationDirectory, sourceDirectory)
 
             ' File.Copy without overwrite fails when the target exists, hence the delete first.
